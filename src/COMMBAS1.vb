@@ -13,4 +13,11 @@ Module COMMBAS1
     Public Const WHITE = &HFFFFFF
     Public Const GRAY = &H8000000F
 
+    ''' <summary>
+    ''' Results of the table classes' database calls: success, a database error, and any other failure.
+    ''' </summary>
+    Public Const DB_OK As Integer = 0
+    Public Const DB_NG As Integer = -100
+    Public Const DB_ERROR As Integer = -1
+
 End Module

@@ -102,10 +102,10 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             sb_sql.Append(" From")
             sb_sql.Append(" [T070CndSummary]")
             sb_sql.Append(" Where")
-            sb_sql.Append(" [T070CndSummary].[com_member_id] = " & Utility.SqlHelper.GetSqlCharForString(s_com_member_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[com_pc_id] = " & Utility.SqlHelper.GetSqlCharForString(s_com_pc_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[login_group_id] = " & Utility.SqlHelper.GetSqlCharForString(s_login_group_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[login_user_id] = " & Utility.SqlHelper.GetSqlCharForString(s_login_user_id))
+            sb_sql.Append(" [T070CndSummary].[com_member_id] = " & DbHelper.GetSqlCharForString(s_com_member_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[com_pc_id] = " & DbHelper.GetSqlCharForString(s_com_pc_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[login_group_id] = " & DbHelper.GetSqlCharForString(s_login_group_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[login_user_id] = " & DbHelper.GetSqlCharForString(s_login_user_id))
 
             ' Any count of affected rows, including zero, counts as success. A delete that matches
             ' nothing still returns 0.
@@ -173,8 +173,8 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             ' Only the login group and user are replaced. Member, PC and all other columns,
             ' including koshin_login_group_id and koshin_login_user_id, are copied unchanged from
             ' the source rows.
-            sb_sql.Append(" " & Utility.SqlHelper.GetSqlCharForString(s_New_login_group_id) & " As [login_group_id] ,")
-            sb_sql.Append(" " & Utility.SqlHelper.GetSqlCharForString(s_New_login_user_id) & " As [login_user_id] ,")
+            sb_sql.Append(" " & DbHelper.GetSqlCharForString(s_New_login_group_id) & " As [login_group_id] ,")
+            sb_sql.Append(" " & DbHelper.GetSqlCharForString(s_New_login_user_id) & " As [login_user_id] ,")
             sb_sql.Append(" [T070CndSummary].[comprint_no],")
             sb_sql.Append(" [T070CndSummary].[shuyaku_kbn],")
             sb_sql.Append(" [T070CndSummary].[okyakusama_kanri_no],")
@@ -197,10 +197,10 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             sb_sql.Append(" From")
             sb_sql.Append(" [T070CndSummary]")
             sb_sql.Append(" Where")
-            sb_sql.Append(" [T070CndSummary].[com_member_id] = " & Utility.SqlHelper.GetSqlCharForString(s_com_member_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[com_pc_id] = " & Utility.SqlHelper.GetSqlCharForString(s_com_pc_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[login_group_id] = " & Utility.SqlHelper.GetSqlCharForString(s_login_group_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[login_user_id] = " & Utility.SqlHelper.GetSqlCharForString(s_login_user_id))
+            sb_sql.Append(" [T070CndSummary].[com_member_id] = " & DbHelper.GetSqlCharForString(s_com_member_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[com_pc_id] = " & DbHelper.GetSqlCharForString(s_com_pc_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[login_group_id] = " & DbHelper.GetSqlCharForString(s_login_group_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[login_user_id] = " & DbHelper.GetSqlCharForString(s_login_user_id))
 
             ' If no source rows match, nothing is inserted and the result is still 0. Callers
             ' cannot tell a copy of zero rows from a copy that found data.
@@ -288,10 +288,10 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             sb_sql.Append(" From")
             sb_sql.Append(" [T070CndSummary]")
             sb_sql.Append(" Where")
-            sb_sql.Append(" [T070CndSummary].[com_member_id] = " & Utility.SqlHelper.GetSqlCharForString(s_com_member_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[com_pc_id] = " & Utility.SqlHelper.GetSqlCharForString(s_com_pc_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[login_group_id] = " & Utility.SqlHelper.GetSqlCharForString(s_login_group_id) & " AND")
-            sb_sql.Append(" [T070CndSummary].[login_user_id] = " & Utility.SqlHelper.GetSqlCharForString(s_login_user_id))
+            sb_sql.Append(" [T070CndSummary].[com_member_id] = " & DbHelper.GetSqlCharForString(s_com_member_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[com_pc_id] = " & DbHelper.GetSqlCharForString(s_com_pc_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[login_group_id] = " & DbHelper.GetSqlCharForString(s_login_group_id) & " AND")
+            sb_sql.Append(" [T070CndSummary].[login_user_id] = " & DbHelper.GetSqlCharForString(s_login_user_id))
 
             ' The number of rows the tool returns is passed straight through to the caller as the
             ' result. The rows themselves are left in dt_P_T070CndSummary.

@@ -9,7 +9,7 @@ Imports System.Text
 ''' Moves data from one of three older programs into the target database on a background thread.
 ''' The worker reports through module fields because the thread entry points take no arguments.
 ''' </summary>
-Module DORVETIX
+Module DORVETIX_Module
 
     ''' <summary>
     ''' スレット実行区分        【 0.止まってループなし / 1.実行中】
