@@ -1,0 +1,95 @@
+Imports System.Windows.Forms
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' Lays out the stand-in target and sources in a temporary folder, runs SQL on them, and closes
+''' (and records) the message boxes that the program shows on the way.
+''' </summary>
+Public Class TestSupport
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "dorvetix-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly dismisser As System.Threading.Thread
+    Private stopping As Boolean
+
+    Public Shared ReadOnly RepoRoot As String = FindRoot()
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        dismisser = New System.Threading.Thread(AddressOf DismissMessageBoxes)
+        dismisser.IsBackground = True
+        dismisser.Start()
+        DORVETIX.DORVETIX_Module.mThread_run_kbn = 1
+    End Sub
+
+    Private Shared Function FindRoot() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(dir, "stubs", "target"))
+            dir = Path.GetDirectoryName(dir.TrimEnd("/"c, "\"c))
+        End While
+        Return dir
+    End Function
+
+    ''' <summary>The stand-in target: Configuration\Settings.xml and target.mdb, as the start script lays them out.</summary>
+    Public Function MakeTarget() As String
+        Dim target As String = Path.Combine(Folder, "target")
+        Directory.CreateDirectory(Path.Combine(target, "Configuration"))
+        File.Copy(Path.Combine(RepoRoot, "stubs", "target", "Configuration", "Settings.xml"), Path.Combine(target, "Configuration", "Settings.xml"))
+        MakeDatabase(Path.Combine(target, "target.mdb"), "target/schema.sql", "target/rows.sql")
+        Return target
+    End Function
+
+    ''' <summary>A SQLite file made from the given files under stubs/.</summary>
+    Public Shared Sub MakeDatabase(ByVal file As String, ByVal ParamArray scripts As String())
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        For Each script As String In scripts
+            Sql(file, System.IO.File.ReadAllText(Path.Combine(RepoRoot, "stubs", script)))
+        Next
+    End Sub
+
+    Public Shared Sub Sql(ByVal file As String, ByVal statements As String)
+        Using connection As New SqliteConnection("Data Source=" & file)
+            connection.Open()
+            Using command As New SqliteCommand(statements, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Shared Function Scalar(ByVal file As String, ByVal query As String) As String
+        Using connection As New SqliteConnection("Data Source=" & file)
+            connection.Open()
+            Using command As New SqliteCommand(query, connection)
+                Return Convert.ToString(command.ExecuteScalar())
+            End Using
+        End Using
+    End Function
+
+    Private Sub DismissMessageBoxes()
+        Dim textField = GetType(Form).Assembly.GetTypes().First(Function(t) t.Name = "MessageBoxForm").GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        While Not stopping
+            Try
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If f.GetType() Is textField.DeclaringType AndAlso f.Visible Then
+                        SyncLock Messages
+                            Messages.Add(f.Text & "|" & CStr(textField.GetValue(f)))
+                        End SyncLock
+                        f.Invoke(New MethodInvoker(AddressOf f.Close))
+                    End If
+                Next
+            Catch
+            End Try
+            System.Threading.Thread.Sleep(50)
+        End While
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        stopping = True
+        dismisser.Join()
+        Try
+            Directory.Delete(Folder, True)
+        Catch
+        End Try
+    End Sub
+End Class
