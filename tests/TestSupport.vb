@@ -21,6 +21,7 @@ Public Class TestSupport
         dismisser.IsBackground = True
         dismisser.Start()
         DORVETIX.DORVETIX_Module.mThread_run_kbn = 1
+        DORVETIX.DORVETIX_Module.i_Iko_setting_pot = 0
     End Sub
 
     Private Shared Function FindRoot() As String
@@ -47,6 +48,28 @@ Public Class TestSupport
             Sql(file, System.IO.File.ReadAllText(Path.Combine(RepoRoot, "stubs", script)))
         Next
     End Sub
+
+    ''' <summary>
+    ''' A YP source folder: its database with one settings row, one user with mail and payment
+    ''' settings, one product and one customer.
+    ''' </summary>
+    Public Function MakeYpSource(Optional ByVal methods As String = "'1', '1'") As String
+        Dim source As String = Path.Combine(Folder, "yp")
+        Dim db As String = Path.Combine(source, "V4.1", "Database", "userdata.mdb")
+        MakeDatabase(db, "sources/yp.sql")
+        Sql(db, "Insert Into MST_MYCOMP Values ('Y1', " & methods & ");" &
+            "Insert Into MST_USER (USER_CODE, USER_NAME, USER_EMAIL_ADDRESS, EM_SEND_TO_ADR, EXC_ACCOUNT_NAME) Values ('U01', 'Taro', 'taro@example.jp', 'to@example.jp', 'Kanyu');" &
+            "Insert Into MST_GOODS (USER_CODE, GOODS_CODE, GOODS_NAME, GOODS_PRICE, GOODS_SIZE, GOODS_WEIGHT) Values ('U01', 'G01', 'Apple', 100, 60, 1.5);" &
+            "Insert Into MST_CUST (USER_CODE, CUST_LONG_CODE, CUST_CODE, CUST_FLG, CUST_NAME, CUST_ADDRESS) Values ('U01', 'C0001', 'C1', '1', 'Hanako', 'Tokyo');")
+        Return source
+    End Function
+
+    ''' <summary>The text of one element of a folder's Settings.xml.</summary>
+    Public Shared Function Stamp(ByVal folder As String, ByVal name As String) As String
+        Dim xdoc As New System.Xml.XmlDocument
+        xdoc.Load(Path.Combine(folder, "Settings.xml"))
+        Return xdoc.SelectSingleNode("/InportSystemSettings/" & name).InnerText
+    End Function
 
     Public Shared Sub Sql(ByVal file As String, ByVal statements As String)
         Using connection As New SqliteConnection("Data Source=" & file)
