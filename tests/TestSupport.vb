@@ -64,6 +64,27 @@ Public Class TestSupport
         Return source
     End Function
 
+    ''' <summary>
+    ''' An EB source folder: its setup row with the given trading-stop value, one installed customer
+    ''' with a department, a product with its note, a sender, a recipient, and two groups, one
+    ''' without detail rows.
+    ''' </summary>
+    Public Function MakeEbSource(Optional ByVal torihikiteisi_kbn As String = "00") As String
+        Dim source As String = Path.Combine(Folder, "eb")
+        Dim db As String = Path.Combine(source, "db", "rdbehs1.mdb")
+        MakeDatabase(db, "sources/eb.sql")
+        Sql(db, "Insert Into gb_donyu Values ('" & torihikiteisi_kbn & "');" &
+            "Insert Into gb_donyukokyaku Values ('12', '34', 'Shop', 'ショップ', 'Sales', '1000001', '13', '東京都', '01', '02', '3', '4', 'Bldg', '03-1111', '0');" &
+            "Insert Into mbKiji Values ('K1', 'Fragile', '0', '20200101', '20200102');" &
+            "Insert Into mbHinmei Values ('H1', 'Tea', 'K1', '60', 'tea', '0', 2, '20200101', '20200102');" &
+            "Insert Into mbTantou Values ('T1', 'Sato', '03-2222');" &
+            "Insert Into mbNiokuri (clnt_seq, clnt_cod, clnt_nm, clnt_tel, clnt_pos, clntken_name, clntsiku_name, clnthojo_name, clntbumonnm_knj, tantou_cod) Values ('0007', 'N7', 'Sender', '03-3333', '1000002', '東京都', '千代田区', '丸の内', 'Dept', 'T1');" &
+            "Insert Into mbOtodoke (ship_seq, ship_cod, ship_nm, ship_tel, ship_pos, shipken_name, shipsiku_name, shiphojo_name) Values ('0042', 'S42', 'Receiver', '03-4444', '1000003', '大阪府', '大阪市', '北区');" &
+            "Insert Into mbGroup Values ('GR1', 'Friends', '20200101', '20200102'), ('GR2', 'Empty', '20200101', '20200102');" &
+            "Insert Into mbGroupMeisai Values ('GR1', '1', '1', '0042', '');")
+        Return source
+    End Function
+
     ''' <summary>The text of one element of a folder's Settings.xml.</summary>
     Public Shared Function Stamp(ByVal folder As String, ByVal name As String) As String
         Dim xdoc As New System.Xml.XmlDocument
