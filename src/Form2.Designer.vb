@@ -55,7 +55,7 @@ Partial Class Form2
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.LightBlue
-        Me.ClientSize = New System.Drawing.Size(380, 92)
+        Me.ClientSize = New System.Drawing.Size(380, 104)
         Me.ControlBox = False
         Me.Controls.Add(Me.Button_cancel)
         Me.Controls.Add(Me.Label_run_msg)
