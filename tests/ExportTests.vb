@@ -42,7 +42,9 @@ Public Class ExportTests
             Assert.Contains("""B12_34"",""H1"",""Tea""", Lines(csv, "T070PdtMst").Single())
             Dim clients As String() = Lines(csv, "T070CliMst")
             Assert.Equal(2, clients.Length)
-            Assert.Contains("""BN0007""", clients(0))
+            ' The sender's prefecture and city make the first address line, the rest the next.
+            Assert.Contains("""BN0007"",""Dept"",""Sender""", clients(0))
+            Assert.Contains("""東京都　千代田区"",""丸の内""", clients(0))
             Assert.Contains("""BT0042""", clients(1))
             ' The group without detail rows still comes out, pointing at no recipient.
             Dim groups As String() = Lines(csv, "T070GrpDlivryPlcMst")
