@@ -22,16 +22,12 @@ Namespace Byd.Connection
         End Sub
 
         Public Shared Sub SetProperty(ByVal name As String, ByVal value As String)
-            SyncLock properties
-                properties(name) = value
-            End SyncLock
+            properties(name) = value
         End Sub
 
         Public Shared Function GetInstance() As DataAccess
             Dim value As String = Nothing
-            SyncLock properties
-                properties.TryGetValue("ConnectionString", value)
-            End SyncLock
+            properties.TryGetValue("ConnectionString", value)
             Return New DataAccess(value)
         End Function
 
