@@ -193,17 +193,12 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
 
             cTELMEVEX_T070PdtMst = New TBL_TELMEVEX_T070PdtMst_Class(cDBSaki)
             mThread_run_msg = "ゆうプリＲ 取込中[2/5] 商品"
-            If System.IO.File.Exists(s_Run_moto_csv_fold_id + "\T070PdtMst.csv") Then
-                i_ret = Sub_Run_Saki_T070PdtMst_Get(cTELMEVEX_T070PdtMst, i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                i_ret = cXMLTOOL.Sub_Run_Saki_Settings_put(s_Run_moto_csv_fold_id, "T070PdtMst", i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
+            i_ret = Sub_Run_Saki_Csv_Get(cXMLTOOL, "T070PdtMst", AddressOf cTELMEVEX_T070PdtMst.Cut_Csv, _
+                                         AddressOf cTELMEVEX_T070PdtMst.T070PdtMst_Select_key_check, _
+                                         AddressOf cTELMEVEX_T070PdtMst.T070PdtMst_Update, AddressOf cTELMEVEX_T070PdtMst.T070PdtMst_Insert)
+            If i_ret < 0 Then
+                i_ret = -1
+                Exit Try
             End If
 
             If mThread_run_kbn = 0 Then
@@ -213,17 +208,12 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
 
             cTELMEVEX_T070CliMst = New TBL_TELMEVEX_T070CliMst_Class(cDBSaki)
             mThread_run_msg = "ゆうプリＲ 取込中[3/5] 顧客"
-            If System.IO.File.Exists(s_Run_moto_csv_fold_id + "\T070CliMst.csv") Then
-                i_ret = Sub_Run_Saki_T070CliMst_Get(cTELMEVEX_T070CliMst, i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                i_ret = cXMLTOOL.Sub_Run_Saki_Settings_put(s_Run_moto_csv_fold_id, "T070CliMst", i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
+            i_ret = Sub_Run_Saki_Csv_Get(cXMLTOOL, "T070CliMst", AddressOf cTELMEVEX_T070CliMst.Cut_Csv, _
+                                         AddressOf cTELMEVEX_T070CliMst.T070CliMst_Select_key_check, _
+                                         AddressOf cTELMEVEX_T070CliMst.T070CliMst_Update, AddressOf cTELMEVEX_T070CliMst.T070CliMst_Insert)
+            If i_ret < 0 Then
+                i_ret = -1
+                Exit Try
             End If
 
             If mThread_run_kbn = 0 Then
@@ -233,17 +223,12 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
 
             cTELMEVEX_T070GrpDlivryPlcMst = New TBL_TELMEVEX_T070GrpDlivryPlcMst_Class(cDBSaki)
             mThread_run_msg = "ゆうプリＲ 取込中[4/5] グループ"
-            If System.IO.File.Exists(s_Run_moto_csv_fold_id + "\T070GrpDlivryPlcMst.csv") Then
-                i_ret = Sub_Run_Saki_T070GrpDlivryPlcMst_Get(cTELMEVEX_T070GrpDlivryPlcMst, i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                i_ret = cXMLTOOL.Sub_Run_Saki_Settings_put(s_Run_moto_csv_fold_id, "T070GrpDlivryPlcMst", i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
+            i_ret = Sub_Run_Saki_Csv_Get(cXMLTOOL, "T070GrpDlivryPlcMst", AddressOf cTELMEVEX_T070GrpDlivryPlcMst.Cut_Csv, _
+                                         AddressOf cTELMEVEX_T070GrpDlivryPlcMst.T070GrpDlivryPlcMst_Select_key_check, _
+                                         AddressOf cTELMEVEX_T070GrpDlivryPlcMst.T070GrpDlivryPlcMst_Update, AddressOf cTELMEVEX_T070GrpDlivryPlcMst.T070GrpDlivryPlcMst_Insert)
+            If i_ret < 0 Then
+                i_ret = -1
+                Exit Try
             End If
 
             If mThread_run_kbn = 0 Then
@@ -253,17 +238,12 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
 
             cTELMEVEX_T070AtcMst = New TBL_TELMEVEX_T070AtcMst_Class(cDBSaki)
             mThread_run_msg = "ゆうプリＲ 取込中[5/5] 記事"
-            If System.IO.File.Exists(s_Run_moto_csv_fold_id + "\T070AtcMst.csv") Then
-                i_ret = Sub_Run_Saki_T070AtcMst_Get(cTELMEVEX_T070AtcMst, i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                i_ret = cXMLTOOL.Sub_Run_Saki_Settings_put(s_Run_moto_csv_fold_id, "T070AtcMst", i_cnt)
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
+            i_ret = Sub_Run_Saki_Csv_Get(cXMLTOOL, "T070AtcMst", AddressOf cTELMEVEX_T070AtcMst.Cut_Csv, _
+                                         AddressOf cTELMEVEX_T070AtcMst.T070AtcMst_Select_key_check, _
+                                         AddressOf cTELMEVEX_T070AtcMst.T070AtcMst_Update, AddressOf cTELMEVEX_T070AtcMst.T070AtcMst_Insert)
+            If i_ret < 0 Then
+                i_ret = -1
+                Exit Try
             End If
 
             If mThread_run_kbn = 0 Then
@@ -644,41 +624,52 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
 #End Region
 
 #Region "ＣＳＶから移行先へ取込 商品・顧客・グループ・記事"
+    Delegate Function Select_key_check_Delegate(ByRef dt_P As DataTable) As Integer
+
     ''' <summary>
-    ''' T070PdtMst.csv: each line updates its row when the key exists and is inserted otherwise.
-    ''' The same pattern serves the three functions after this one.
+    ''' One table's CSV (T070PdtMst, T070CliMst, T070GrpDlivryPlcMst or T070AtcMst), if the folder
+    ''' holds it: each line is cut into the table's class, then updates its row when the key exists
+    ''' and is inserted otherwise. The count is stamped under the table's name.
     ''' </summary>
-    Function Sub_Run_Saki_T070PdtMst_Get(ByRef cTELMEVEX_T070PdtMst As TBL_TELMEVEX_T070PdtMst_Class, _
-                                         ByRef i_P_cnt As Integer) As Integer
+    Function Sub_Run_Saki_Csv_Get(ByRef cXMLTOOL As XMLTOOL.cXMLTOOL, _
+                                  ByVal s_P_tbl_name As String, _
+                                  ByVal f_P_Cut_Csv As Action(Of String, String, String), _
+                                  ByVal f_P_Select_key_check As Select_key_check_Delegate, _
+                                  ByVal f_P_Update As Func(Of Integer), _
+                                  ByVal f_P_Insert As Func(Of Integer)) As Integer
         Dim i_ret As Integer = 0
+        Dim i_cnt As Integer = 0
         Dim sr As IO.StreamReader = Nothing
         Dim s_in_str As String = Nothing
-        Dim dt_T070PdtMst As DataTable = Nothing
+        Dim dt_key As DataTable = Nothing
 
         Try
+            If Not System.IO.File.Exists(s_Run_moto_csv_fold_id + "\" + s_P_tbl_name + ".csv") Then
+                i_ret = 0
+                Exit Try
+            End If
             i_ret = -1
-            i_P_cnt = 0
-            sr = New IO.StreamReader(s_Run_moto_csv_fold_id + "\T070PdtMst.csv", New System.Text.UTF8Encoding(False))
+            sr = New IO.StreamReader(s_Run_moto_csv_fold_id + "\" + s_P_tbl_name + ".csv", New System.Text.UTF8Encoding(False))
             s_in_str = sr.ReadLine()
             While s_in_str IsNot Nothing
-                cTELMEVEX_T070PdtMst.Cut_Csv(s_in_str, s_Telmevex_com_member_id, s_Telmevex_com_pc_id)
+                f_P_Cut_Csv(s_in_str, s_Telmevex_com_member_id, s_Telmevex_com_pc_id)
 
-                i_ret = cTELMEVEX_T070PdtMst.T070PdtMst_Select_key_check(dt_T070PdtMst)
+                i_ret = f_P_Select_key_check(dt_key)
                 If i_ret <= -100 Then
                     i_ret = -1
                     Exit Try
                 End If
                 If i_ret > 0 Then
-                    i_ret = cTELMEVEX_T070PdtMst.T070PdtMst_Update()
+                    i_ret = f_P_Update()
                 Else
-                    i_ret = cTELMEVEX_T070PdtMst.T070PdtMst_Insert()
+                    i_ret = f_P_Insert()
                 End If
                 If i_ret < 0 Then
                     i_ret = -1
                     Exit Try
                 End If
 
-                i_P_cnt = i_P_cnt + 1
+                i_cnt = i_cnt + 1
                 If mThread_run_kbn = 0 Then
                     i_ret = -1
                     Exit Try
@@ -686,169 +677,18 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
                 s_in_str = sr.ReadLine()
             End While
 
+            i_ret = cXMLTOOL.Sub_Run_Saki_Settings_put(s_Run_moto_csv_fold_id, s_P_tbl_name, i_cnt)
+            If i_ret < 0 Then
+                i_ret = -1
+                Exit Try
+            End If
             i_ret = 0
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生905")
             i_ret = -1
         Finally
             If sr IsNot Nothing Then sr.Close()
-            If dt_T070PdtMst IsNot Nothing Then dt_T070PdtMst.Dispose()
-        End Try
-        Return i_ret
-    End Function
-
-    ''' <summary>
-    ''' T070CliMst.csv, senders and recipients alike.
-    ''' </summary>
-    Function Sub_Run_Saki_T070CliMst_Get(ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class, _
-                                         ByRef i_P_cnt As Integer) As Integer
-        Dim i_ret As Integer = 0
-        Dim sr As IO.StreamReader = Nothing
-        Dim s_in_str As String = Nothing
-        Dim dt_T070CliMst As DataTable = Nothing
-
-        Try
-            i_ret = -1
-            i_P_cnt = 0
-            sr = New IO.StreamReader(s_Run_moto_csv_fold_id + "\T070CliMst.csv", New System.Text.UTF8Encoding(False))
-            s_in_str = sr.ReadLine()
-            While s_in_str IsNot Nothing
-                cTELMEVEX_T070CliMst.Cut_Csv(s_in_str, s_Telmevex_com_member_id, s_Telmevex_com_pc_id)
-
-                i_ret = cTELMEVEX_T070CliMst.T070CliMst_Select_key_check(dt_T070CliMst)
-                If i_ret <= -100 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                If i_ret > 0 Then
-                    i_ret = cTELMEVEX_T070CliMst.T070CliMst_Update()
-                Else
-                    i_ret = cTELMEVEX_T070CliMst.T070CliMst_Insert()
-                End If
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-
-                i_P_cnt = i_P_cnt + 1
-                If mThread_run_kbn = 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                s_in_str = sr.ReadLine()
-            End While
-
-            i_ret = 0
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生906")
-            i_ret = -1
-        Finally
-            If sr IsNot Nothing Then sr.Close()
-            If dt_T070CliMst IsNot Nothing Then dt_T070CliMst.Dispose()
-        End Try
-        Return i_ret
-    End Function
-
-    ''' <summary>
-    ''' T070GrpDlivryPlcMst.csv.
-    ''' </summary>
-    Function Sub_Run_Saki_T070GrpDlivryPlcMst_Get(ByRef cTELMEVEX_T070GrpDlivryPlcMst As TBL_TELMEVEX_T070GrpDlivryPlcMst_Class, _
-                                                  ByRef i_P_cnt As Integer) As Integer
-        Dim i_ret As Integer = 0
-        Dim sr As IO.StreamReader = Nothing
-        Dim s_in_str As String = Nothing
-        Dim dt_T070GrpDlivryPlcMst As DataTable = Nothing
-
-        Try
-            i_ret = -1
-            i_P_cnt = 0
-            sr = New IO.StreamReader(s_Run_moto_csv_fold_id + "\T070GrpDlivryPlcMst.csv", New System.Text.UTF8Encoding(False))
-            s_in_str = sr.ReadLine()
-            While s_in_str IsNot Nothing
-                cTELMEVEX_T070GrpDlivryPlcMst.Cut_Csv(s_in_str, s_Telmevex_com_member_id, s_Telmevex_com_pc_id)
-
-                i_ret = cTELMEVEX_T070GrpDlivryPlcMst.T070GrpDlivryPlcMst_Select_key_check(dt_T070GrpDlivryPlcMst)
-                If i_ret <= -100 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                If i_ret > 0 Then
-                    i_ret = cTELMEVEX_T070GrpDlivryPlcMst.T070GrpDlivryPlcMst_Update()
-                Else
-                    i_ret = cTELMEVEX_T070GrpDlivryPlcMst.T070GrpDlivryPlcMst_Insert()
-                End If
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-
-                i_P_cnt = i_P_cnt + 1
-                If mThread_run_kbn = 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                s_in_str = sr.ReadLine()
-            End While
-
-            i_ret = 0
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生907")
-            i_ret = -1
-        Finally
-            If sr IsNot Nothing Then sr.Close()
-            If dt_T070GrpDlivryPlcMst IsNot Nothing Then dt_T070GrpDlivryPlcMst.Dispose()
-        End Try
-        Return i_ret
-    End Function
-
-    ''' <summary>
-    ''' T070AtcMst.csv.
-    ''' </summary>
-    Function Sub_Run_Saki_T070AtcMst_Get(ByRef cTELMEVEX_T070AtcMst As TBL_TELMEVEX_T070AtcMst_Class, _
-                                         ByRef i_P_cnt As Integer) As Integer
-        Dim i_ret As Integer = 0
-        Dim sr As IO.StreamReader = Nothing
-        Dim s_in_str As String = Nothing
-        Dim dt_T070AtcMst As DataTable = Nothing
-
-        Try
-            i_ret = -1
-            i_P_cnt = 0
-            sr = New IO.StreamReader(s_Run_moto_csv_fold_id + "\T070AtcMst.csv", New System.Text.UTF8Encoding(False))
-            s_in_str = sr.ReadLine()
-            While s_in_str IsNot Nothing
-                cTELMEVEX_T070AtcMst.Cut_Csv(s_in_str, s_Telmevex_com_member_id, s_Telmevex_com_pc_id)
-
-                i_ret = cTELMEVEX_T070AtcMst.T070AtcMst_Select_key_check(dt_T070AtcMst)
-                If i_ret <= -100 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                If i_ret > 0 Then
-                    i_ret = cTELMEVEX_T070AtcMst.T070AtcMst_Update()
-                Else
-                    i_ret = cTELMEVEX_T070AtcMst.T070AtcMst_Insert()
-                End If
-                If i_ret < 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-
-                i_P_cnt = i_P_cnt + 1
-                If mThread_run_kbn = 0 Then
-                    i_ret = -1
-                    Exit Try
-                End If
-                s_in_str = sr.ReadLine()
-            End While
-
-            i_ret = 0
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生908")
-            i_ret = -1
-        Finally
-            If sr IsNot Nothing Then sr.Close()
-            If dt_T070AtcMst IsNot Nothing Then dt_T070AtcMst.Dispose()
+            If dt_key IsNot Nothing Then dt_key.Dispose()
         End Try
         Return i_ret
     End Function
