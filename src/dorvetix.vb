@@ -107,6 +107,17 @@ Module DORVETIX_Module
     Public i_Iko_setting_pot = 0
     Private s_Iko_setting_Bkup_fold_id As String = ""
 
+    ''' <summary>
+    ''' Windows Forms under Mono is not safe across threads, so a message from the worker thread
+    ''' is shown on the thread of the first open form; this module member hides Interaction.MsgBox.
+    ''' </summary>
+    Public Function MsgBox(ByVal Prompt As Object, Optional ByVal Buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal Title As Object = Nothing) As MsgBoxResult
+        If Application.OpenForms.Count > 0 AndAlso Application.OpenForms(0).InvokeRequired Then
+            Return Application.OpenForms(0).Invoke(New Func(Of Object, MsgBoxStyle, Object, MsgBoxResult)(AddressOf MsgBox), Prompt, Buttons, Title)
+        End If
+        Return Interaction.MsgBox(Prompt, Buttons, Title)
+    End Function
+
     Public Sub Sub_Run_Init()
         Dim i_ret As Integer
         Dim s_file_fold_id As String = ""
