@@ -288,11 +288,11 @@ Public Class DbHelper
 
         Try
             ' Empty or null input gives NULL, and non-numeric input such as "abc" throws. The
-            ' value goes in unquoted as its string form, e.g. 12.5 gives 12.5.
+            ' value goes in unquoted as a plain number, e.g. 12.5 gives 12.5 and "1,000" 1000.
             If IsValue(objData, VALUE_STATE.STS_NUMBER) = False Then
                 retValue = "NULL"
             Else
-                retValue = Core.ReplaceNullValueAsString(objData, String.Empty)
+                retValue = CDec(objData).ToString(System.Globalization.CultureInfo.InvariantCulture)
             End If
         Catch ex As Exception
             Throw ex
@@ -328,11 +328,10 @@ Public Class DbHelper
                 Dim strDate As String = String.Empty
 
                 If withTime = True Then
-                    ' In a custom format "/" and ":" are replaced by the current culture's
-                    ' separators, so the literal depends on machine settings.
-                    strDate = CDate(objData).ToString("yyyy/MM/dd HH:mm:ss")
+                    ' The invariant culture keeps "/" and ":" whatever the machine's settings.
+                    strDate = CDate(objData).ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                 Else
-                    strDate = CDate(objData).ToString("yyyy/MM/dd")
+                    strDate = CDate(objData).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 ' This reads SysInfo.SQLType, not DbClass.SqlType. A value other than 0 or 1

@@ -1082,6 +1082,7 @@ Public Class Form1
             If timer2.Enabled Then
                 timer2.Enabled = False
             End If
+            RemoveHandler timer2.Tick, AddressOf Sub_Form2_Dsp
 
             ' Checks OpenForms first, so Stop can run from Finally even when Form2 was never
             ' shown.

@@ -561,13 +561,12 @@ Public Class TBL_TELMEVEX_T070MstMailText_Class
         Try
             ' Each tab becomes a CR LF pair, so the stored text keeps its line breaks. For
             ' example, "a", tab, "b" (3 characters) is stored as "a", CR, LF, "b" (4 characters).
-            ' If a source field is Nothing, Replace throws, the message box appears, and the
-            ' remaining conversions in this call are skipped.
-            s_Memo_mail_subject_memo1 = s_mail_subject_memo1.Replace((Chr(9)), (vbCrLf))       'タブをｃｒｌｆに
-            s_Memo_mail_subject_memo2 = s_mail_subject_memo2.Replace((Chr(9)), (vbCrLf))       'タブをｃｒｌｆに
-            s_Memo_mail_body_prefix = s_mail_body_prefix.Replace((Chr(9)), (vbCrLf))           'タブをｃｒｌｆに
-            s_Memo_mail_body_text = s_mail_body_text.Replace((Chr(9)), (vbCrLf))               'タブをｃｒｌｆに
-            s_Memo_mail_body_suffix = s_mail_body_suffix.Replace((Chr(9)), (vbCrLf))           'タブをｃｒｌｆに
+            ' A source field that is Nothing or empty gives Nothing, which is stored as empty text.
+            s_Memo_mail_subject_memo1 = Replace(s_mail_subject_memo1, Chr(9), vbCrLf)          'タブをｃｒｌｆに
+            s_Memo_mail_subject_memo2 = Replace(s_mail_subject_memo2, Chr(9), vbCrLf)          'タブをｃｒｌｆに
+            s_Memo_mail_body_prefix = Replace(s_mail_body_prefix, Chr(9), vbCrLf)              'タブをｃｒｌｆに
+            s_Memo_mail_body_text = Replace(s_mail_body_text, Chr(9), vbCrLf)                  'タブをｃｒｌｆに
+            s_Memo_mail_body_suffix = Replace(s_mail_body_suffix, Chr(9), vbCrLf)              'タブをｃｒｌｆに
 
             ' An empty or unparsable registration date is replaced by the current time. During
             ' Update this means an empty s_toroku_ymd overwrites the stored registration date with

@@ -280,7 +280,8 @@ Public Class TELMEVEX_EB_TOOL_Class
                 Exit Try
             End If
 
-            i_ret = 0
+            ' The sender count is kept for the write below; no senders counts as 0.
+            If i_ret < 0 Then i_ret = 0
 
             If i_ret >= 0 Then
                 ' Both tables are read before anything is written, because one routine writes them
@@ -1398,7 +1399,7 @@ Public Class TELMEVEX_EB_TOOL_Class
 
         Try
             s_user_id = s_P_user_id
-            s_user_id = s_user_id.Replace("\\", "_")
+            s_user_id = s_user_id.Replace("\", "_")
             s_user_id = s_user_id.Replace("/", "_")
             s_user_id = s_user_id.Replace(":", "_")
             s_user_id = s_user_id.Replace(",", "_")

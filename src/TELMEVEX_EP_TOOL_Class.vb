@@ -323,6 +323,7 @@ Public Class TELMEVEX_EP_TOOL_Class
             '==========================================================================================
             '荷送人は作らない 20120410
             ret = 0
+            dt_EP_emkniokuri = New DataTable
             '########################################################################################################
             '####     E-発行荷送人  移行元データ取得　To作成    　　
             '########################################################################################################
@@ -355,9 +356,9 @@ Public Class TELMEVEX_EP_TOOL_Class
                 ret_tods = -1
             End If
 
-            ' Senders and recipients share one file, so it is written when either count is
-            ' positive. With no rows nothing is written, and a T070CliMst.csv left in the
-            ' folder by an earlier run stays as it was.
+            ' Senders and recipients share one file; the sender rows were dropped above, so it
+            ' holds the recipients. With no rows nothing is written, and a T070CliMst.csv left
+            ' in the folder by an earlier run stays as it was.
             If ret > 0 OrElse ret_tods > 0 Then
                 ret = Me.Sub_Run_Moto_Ep_emkniokuri_emktodsaki_CSV_Put( _
                                                     cEP_emkniokuri, dt_EP_emkniokuri _

@@ -261,6 +261,7 @@ Module DORVETIX_Module
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生302")
             i_ret = -1
         Finally
+            mThread_member_nm_mutex.Dispose()
         End Try
     End Sub
 
@@ -419,6 +420,7 @@ Module DORVETIX_Module
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生304")
         Finally
+            mThread_mutex.Dispose()
         End Try
 
         ' The completion message is shown only for a migration. A deletion finishes silently.
@@ -633,16 +635,16 @@ Module DORVETIX_Module
 
             cnt_iko = s_Iko_setting_com_member_id.Length
 
-            ' The four setting arrays are kept the same length. When the count exceeds the
-            ' capacity, the capacity doubles once; for example, 16 slots and a count of 20
-            ' give 32 slots.
-            If i_Iko_setting_pot > cnt_iko Then
+            ' The four setting arrays are kept the same length. While the count exceeds the
+            ' capacity, the capacity doubles; for example, 16 slots and a count of 40 give 64
+            ' slots.
+            While i_Iko_setting_pot > cnt_iko
                 cnt_iko = cnt_iko * 2
                 ReDim Preserve s_Iko_setting_com_member_id(cnt_iko - 1)
                 ReDim Preserve s_Iko_setting_com_pc_id(cnt_iko - 1)
                 ReDim Preserve s_Iko_setting_login_group_id(cnt_iko - 1)
                 ReDim Preserve s_Iko_setting_login_user_id(cnt_iko - 1)
-            End If
+            End While
             ' Get_iko fills the resized arrays and the backup folder, which are then passed to
             ' the next TELMEVEX_TELMEVEX_TOOL_Class that is built.
             cTELMEVEX_TOOL.Get_iko(i_Iko_setting_pot, s_Iko_setting_com_member_id, s_Iko_setting_com_pc_id, s_Iko_setting_login_group_id, s_Iko_setting_login_user_id, s_Iko_setting_Bkup_fold_id)

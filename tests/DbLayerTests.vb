@@ -31,6 +31,21 @@ Public Class DbLayerTests
     End Sub
 
     <Fact>
+    Public Sub Text_over_the_size_is_cut_to_that_size()
+        Using t As New TestSupport
+            Dim db As New DBTOOL.cDBTOOL(1, 1, 0, Path.Combine(t.Folder, "none.mdb"), "")
+            Dim name As String = New String("あ"c, 30)
+            Dim memo As String = New String("あ"c, 70)
+
+            db.Check_String(name, 20)
+            db.Check_String_memo(memo, 60)
+
+            Assert.Equal(20, name.Length)
+            Assert.Equal(60, memo.Length)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_csv_line_reads_back_with_commas_and_quotes()
         Using t As New TestSupport
             Dim db As New DBTOOL.cDBTOOL(1, 1, 0, Path.Combine(t.Folder, "none.mdb"), "")

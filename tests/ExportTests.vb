@@ -53,6 +53,13 @@ Public Class ExportTests
             Assert.Contains("""GR2"",""Empty"",""1"",""BT""", groups(1))
             Assert.Contains("""Fragile""", Lines(csv, "T070AtcMst").Single())
             Assert.Equal("1", TestSupport.Stamp(csv, "System"))
+
+            ' Senders without recipients still come out; a backslash in the code becomes "_".
+            TestSupport.Sql(Path.Combine(source, "db", "rdbehs1.mdb"), "Delete From mbOtodoke; Update gb_donyukokyaku Set ehk_cod = '1\2'")
+            Sub_Run(0, 1, 1, source, "secret", csv)
+            Dim sender As String = Lines(csv, "T070CliMst").Single()
+            Assert.Contains("""B1_2_34""", sender)
+            Assert.Contains("""BN0007""", sender)
         End Using
     End Sub
 
@@ -66,6 +73,7 @@ Public Class ExportTests
             TestSupport.Sql(db, "Insert Into emddaityo Values ('EP1', 'Member', '00', '20000101', '99991231');" &
                 "Insert Into emddaityo_kk (commember_id, comkyk_cd, combmn_cd, comkoknm_knj, combmnnm_knj, combmn_uncin_kbn, comtekiyostr_ymd, comtekiyoend_ymd) Values ('EP1', 'K01', 'B01', 'Corp', 'Branch', '0', '20000101', '99991231');" &
                 "Insert Into emkhinmei (comkyk_cd, combmn_cd, hinmei_cd, hinmei_knj, juryo, tanka, kosu_henkanmae, kosu_henkango) Values ('K01', 'B01', 'P1', 'Rice', 2.5, 300, 1, 1);" &
+                "Insert Into emkniokuri (comkyk_cd, combmn_cd, niokuri_cd, niokurinm1_knj) Values ('K01', 'B01', 'S1', 'Sender');" &
                 "Insert Into emktodsaki (comkyk_cd, combmn_cd, todoke_cd, todokenm1_knj, todokeadr1_knj) Values ('K01', 'B01', 'D1', 'Dest', 'Osaka');")
             Directory.CreateDirectory(Path.Combine(source, "bin"))
             File.WriteAllText(Path.Combine(source, "bin", "EHASSO_PRO_DB.xml"), File.ReadAllText(Path.Combine(TestSupport.RepoRoot, "stubs", "sources", "EHASSO_PRO_DB.xml")).Replace("C:\eHakko\ep.db", db))
@@ -75,6 +83,7 @@ Public Class ExportTests
             Assert.Contains("移行処理|処理が正常に完了しました", t.Messages)
             Assert.Contains("""PK01_B01""", Lines(csv, "YPRUSER").Single())
             Assert.Contains("""PK01_B01"",""P1"",""Rice""", Lines(csv, "T070PdtMst").Single())
+            ' Only recipients: the sender step is off.
             Assert.Contains("""PTD1""", Lines(csv, "T070CliMst").Single())
         End Using
     End Sub

@@ -55,4 +55,21 @@ Public Class MigrationTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Exit_removes_more_template_users_than_twice_the_first_capacity()
+        Using t As New TestSupport
+            Dim db As String = Connect(t)
+            For i As Integer = 1 To 39
+                TestSupport.Sql(db, "Insert Into T070UsrLinMst (com_member_id, com_pc_id, login_user_id, login_user_name, login_group_id, del_kbn, shiharai_kigen) Values ('M001', 'PC01', 'T" & i & "', '移行用初期設定', 'G01', '0', 0)")
+            Next
+
+            Sub_Run(0, 0, 0, t.MakeYpSource(), "secret", Path.Combine(t.Folder, "csv"))
+            Sub_Run(1, -1, -1, "", "", "")
+
+            Assert.Equal(40, DORVETIX_Module.i_Iko_setting_pot)
+            Assert.Equal("0", TestSupport.Scalar(db, "Select Count(*) From T070UsrLinMst Where login_user_name = '移行用初期設定'"))
+            Assert.DoesNotContain(t.Messages, Function(m) m.StartsWith("例外"))
+        End Using
+    End Sub
+
 End Class

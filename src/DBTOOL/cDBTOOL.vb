@@ -430,10 +430,10 @@ Namespace DBTOOL
                 s_P_item = s_P_item.Replace(vbCr, "").Replace(vbLf, "")
                 i = SUB_Unicode_lenght(s_P_item.Trim)
                 ' The width check uses the trimmed text, but text within the size keeps its
-                ' spaces. Text over the size becomes the first 50 full-width units of the trimmed
-                ' text.
+                ' spaces. Text over the size becomes the first i_P_item_size full-width units of
+                ' the trimmed text.
                 If i > i_P_item_size Then
-                    SUB_Unicode_mult_substring(s_P_item.Trim, out, 1, 50, 50)
+                    SUB_Unicode_mult_substring(s_P_item.Trim, out, 1, i_P_item_size, i_P_item_size)
                     s_P_item = out(0)
                 End If
             End If
@@ -452,7 +452,7 @@ Namespace DBTOOL
                 s_P_item = s_P_item.Replace(vbCrLf, vbTab).Replace(vbCr, vbTab).Replace(vbLf, vbTab)
                 i = SUB_Unicode_lenght(s_P_item.Trim)
                 If i > i_P_item_size Then
-                    SUB_Unicode_mult_substring(s_P_item.Trim, out, 1, 50, 50)
+                    SUB_Unicode_mult_substring(s_P_item.Trim, out, 1, i_P_item_size, i_P_item_size)
                     s_P_item = out(0)
                 End If
             End If
@@ -663,12 +663,12 @@ RET0:
                         Ret = -1
                         GoTo RET1
                     End If
-                    ' A high surrogate (D800–DB7F) followed by a low surrogate is one pair: class
+                    ' A high surrogate (D800–DBFF) followed by a low surrogate is one pair: class
                     ' 4, two chars. If the next char is not a low surrogate, only the high one is
                     ' consumed, with class 2. A high surrogate in the last position skips this
                     ' block and is classed 2 below.
                     If i_P_Next_pot + 1 < s_P_item.Length AndAlso
-                        (i_work >= &HD800 AndAlso i_work <= &HDB7F) Then
+                        (i_work >= &HD800 AndAlso i_work <= &HDBFF) Then
                         ' 上位サロゲートペア
                         i_P_Byte_Length = 2
                         s_work = s_P_item.Substring(i_P_Next_pot + 1, 1)

@@ -185,13 +185,12 @@ s_Kotei_get_exit:
             '終了'または見読み込みのとき
             If i_Wr_kbn < 0 OrElse i_Wr_kbn = 1 Then
                 'SQLの種類設定
-                Sub_Settings_SqlType(0)
+                iRet = Sub_Settings_SqlType(0)
             Else
                 'ローカルコピー
-                Sub_Settings_Copy()
+                iRet = Sub_Settings_Copy()
             End If
 
-            iRet = 0
 s_Kotei_wr_exit:
             Return iRet
         Catch ex As Exception
