@@ -55,11 +55,14 @@ Public Class ExportTests
             Assert.Equal("1", TestSupport.Stamp(csv, "System"))
 
             ' Senders without recipients still come out; a backslash in the code becomes "_".
-            TestSupport.Sql(Path.Combine(source, "db", "rdbehs1.mdb"), "Delete From mbOtodoke; Update gb_donyukokyaku Set ehk_cod = '1\2'")
+            ' An address split over two lines keeps its last char when the first line ends short.
+            TestSupport.Sql(Path.Combine(source, "db", "rdbehs1.mdb"), "Delete From mbOtodoke; Update gb_donyukokyaku Set ehk_cod = '1\2';" &
+                "Update mbNiokuri Set clnthojo_name = '丸の内1丁目1番1号グラントウキョウノースタワー101'")
             Sub_Run(0, 1, 1, source, "secret", csv)
             Dim sender As String = Lines(csv, "T070CliMst").Single()
             Assert.Contains("""B1_2_34""", sender)
             Assert.Contains("""BN0007""", sender)
+            Assert.Contains("""丸の内1丁目1番1号グラン"",""トウキョウノースタワー101""", sender)
         End Using
     End Sub
 

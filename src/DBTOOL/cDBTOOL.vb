@@ -492,6 +492,9 @@ Namespace DBTOOL
                 ' s_P_text must already hold s_P_text_max entries; a shorter array raises, shows a
                 ' message and returns -1.
                 For i = 0 To s_P_text_max - 1
+                    ' A piece can end a half-width unit short before a wide char, so the last
+                    ' piece may run to the max and the text's end is not lost.
+                    If i = s_P_text_max - 1 Then i_text_char_length = s_P_text_char_max
                     s_P_text(i) = SUB_Unicode_Substring(s_P_string, n, i_text_char_length)
                 Next
             Catch ex As Exception
