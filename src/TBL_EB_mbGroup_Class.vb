@@ -121,10 +121,10 @@ Public Class TBL_EB_mbGroup_Class
             sSql.Append(" [gb_donyukokyaku].[ehb_cod],")
             sSql.Append(" [mbGroup].[group_cod],")
             sSql.Append(" [mbGroup].[group_nm],")
-            sSql.Append(" [mbGroupMeisai].[groupmeisai_seq],")
-            sSql.Append(" [mbGroupMeisai].[groupmeisai_sub_seq],")
-            sSql.Append(" [mbGroupMeisai].[ship_seq],")
-            sSql.Append(" [mbGroupMeisai].[clnt_seq],")
+            sSql.Append(" [mbGroup].[groupmeisai_seq],")
+            sSql.Append(" [mbGroup].[groupmeisai_sub_seq],")
+            sSql.Append(" [mbGroup].[ship_seq],")
+            sSql.Append(" [mbGroup].[clnt_seq],")
             sSql.Append(" [mbGroup].[regist_ymd],")
             sSql.Append(" [mbGroup].[update_ymd]")
             sSql.Append(" From")
@@ -149,7 +149,7 @@ Public Class TBL_EB_mbGroup_Class
             ' The comma joins the subquery to gb_donyukokyaku with no condition, so each group row
             ' repeats once per site: 5 group rows and 3 sites give 15 rows, and no sites give no
             ' rows and -1.
-            sSql.Append(" ),")
+            sSql.Append(" ) As [mbGroup],")
             '全ｸﾗｲｱﾝﾄＳＱＬ作成 S
             sSql.Append(" [gb_donyukokyaku]")
             '全ｸﾗｲｱﾝﾄＳＱＬ作成 E
@@ -159,9 +159,9 @@ Public Class TBL_EB_mbGroup_Class
             sSql.Append(" [gb_donyukokyaku].[ehk_cod], ")
             sSql.Append(" [gb_donyukokyaku].[ehb_cod],")
             sSql.Append(" [mbGroup].[group_cod],")
-            sSql.Append(" [mbGroupMeisai].[groupmeisai_seq],")
-            sSql.Append(" [mbGroupMeisai].[groupmeisai_sub_seq],")
-            sSql.Append(" [mbGroupMeisai].[ship_seq]")
+            sSql.Append(" [mbGroup].[groupmeisai_seq],")
+            sSql.Append(" [mbGroup].[groupmeisai_sub_seq],")
+            sSql.Append(" [mbGroup].[ship_seq]")
 
 
             i_sqlret = ccDbtool.SqlSelect(sSql.ToString, dt_P_mbGroup)

@@ -130,7 +130,7 @@ Public Class TBL_EB_mbHinmei_Class
             sSql.Append(" [mbHinmei].[sina_suryo],")
             sSql.Append(" [mbHinmei].[regist_ymd],")
             sSql.Append(" [mbHinmei].[update_ymd],")
-            sSql.Append(" [mbKiji].[kiji_nm]")
+            sSql.Append(" [mbHinmei].[kiji_nm]")
             sSql.Append(" From")
             sSql.Append(" (")
             sSql.Append(" Select ")
@@ -155,7 +155,7 @@ Public Class TBL_EB_mbHinmei_Class
             ' The comma joins the subquery to gb_donyukokyaku with no condition, so each product
             ' repeats once per site: 20 products and 3 sites give 60 rows, and no sites give no
             ' rows and -1.
-            sSql.Append(" ),")
+            sSql.Append(" ) As [mbHinmei],")
             '全ｸﾗｲｱﾝﾄＳＱＬ作成 S
             sSql.Append(" [gb_donyukokyaku]")
             '全ｸﾗｲｱﾝﾄＳＱＬ作成 E

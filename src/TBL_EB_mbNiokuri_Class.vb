@@ -204,8 +204,8 @@ Public Class TBL_EB_mbNiokuri_Class
             sbSQLcom.Append(" [mbNiokuri].[default_flg],")
             sbSQLcom.Append(" [mbNiokuri].[regist_ymd],")
             sbSQLcom.Append(" [mbNiokuri].[update_ymd],")
-            sbSQLcom.Append(" [mbTantou].[tantou_nm],")
-            sbSQLcom.Append(" [mbTantou].[tantou_tel]")
+            sbSQLcom.Append(" [mbNiokuri].[tantou_nm],")
+            sbSQLcom.Append(" [mbNiokuri].[tantou_tel]")
             sbSQLcom.Append(" From")
             sbSQLcom.Append(" (")
             sbSQLcom.Append(" Select ")
@@ -242,7 +242,7 @@ Public Class TBL_EB_mbNiokuri_Class
             ' The sender rows are listed with gb_donyukokyaku and no join condition, so every
             ' sender row pairs with every client and site row. For example, 4 sender rows and 3
             ' client rows give 12 result rows.
-            sbSQLcom.Append(" ),")
+            sbSQLcom.Append(" ) As [mbNiokuri],")
             sbSQLcom.Append(" [gb_donyukokyaku]")
             ' Row positions passed to mbNiokuri_Get follow this order: client code, then site
             ' code, then sender sequence.

@@ -1,7 +1,6 @@
 ' Stand-in for the target program's own data-access library (Byd.Connection), which can't be had.
 ' It opens the SQLite file named by "Data Source" in the connection string through Mono.Data.Sqlite.
 Imports System.Collections.Generic
-Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace Byd.Connection
@@ -78,17 +77,13 @@ Namespace Byd.Connection
     Public Class PreparedQuery
         Implements IDisposable
 
-        ' Jet accepts "From ( Select … From A Left Join B On … ), [C]" with the outer query naming
-        ' [A].[col]; SQLite does not, so the inner From clause is lifted into the outer query.
-        Private Shared ReadOnly jetDerivedFrom As New Regex("From\s*\(\s*Select\s.*?\sFrom\s(.*?)\)\s*,", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-
         Private ReadOnly accessor As DataAccess
         Private ReadOnly sql As String
         Private command As SqliteCommand
 
         Friend Sub New(ByVal accessor As DataAccess, ByVal sql As String)
             Me.accessor = accessor
-            Me.sql = jetDerivedFrom.Replace(sql, "From $1,")
+            Me.sql = sql
         End Sub
 
         Private Function Prepare() As SqliteCommand
