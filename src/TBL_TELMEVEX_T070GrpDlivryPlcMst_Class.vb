@@ -578,22 +578,22 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
             ' Cleared first so a failure part way through returns "" rather than a partial line.
             s_P_Csvout_rec = ""
             sqlstr.Length = 0
-            ' Each value is written inside double quotes as it stands. The 13-field order here
-            ' must match the indexes 0 to 12 read by Cut_Csv so a line written here can be read
-            ' back.
-            sqlstr.Append("""" & s_com_member_id & """,")
-            sqlstr.Append("""" & s_com_pc_id & """,")
-            sqlstr.Append("""" & s_login_group_id & """,")
-            sqlstr.Append("""" & s_login_user_id & """,")
-            sqlstr.Append("""" & s_todoke_group_cd & """,")
-            sqlstr.Append("""" & s_todoke_group_nm & """,")
-            sqlstr.Append("""" & s_sort_seq & """,")
-            sqlstr.Append("""" & s_kokyaku_long_cd & """,")
-            sqlstr.Append("""" & s_del_kbn & """,")
-            sqlstr.Append("""" & s_toroku_ymd & """,")
-            sqlstr.Append("""" & s_koshin_login_group_id & """,")
-            sqlstr.Append("""" & s_koshin_login_user_id & """,")
-            sqlstr.Append("""" & s_koshin_ymd & """")
+            ' Each value is written inside double quotes, with any quote in it doubled. The
+            ' 13-field order here must match the indexes 0 to 12 read by Cut_Csv so a line written
+            ' here can be read back.
+            sqlstr.Append("""" & Replace(s_com_member_id, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_com_pc_id, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_login_group_id, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_login_user_id, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_todoke_group_cd, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_todoke_group_nm, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_sort_seq, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_kokyaku_long_cd, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_del_kbn, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_toroku_ymd, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_koshin_login_group_id, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_koshin_login_user_id, """", """""") & """,")
+            sqlstr.Append("""" & Replace(s_koshin_ymd, """", """""") & """")
             s_P_Csvout_rec = sqlstr.ToString
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5072")

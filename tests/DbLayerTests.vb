@@ -54,14 +54,14 @@ Public Class DbLayerTests
             product.Clear()
             product.s_login_user_id = "YU01"
             product.s_shohin_cd = "G01"
-            product.s_shohin_nm = "Apple, ""Fuji"""
+            product.s_shohin_nm = "Apple ""Fuji"", red"
             product.Check()
             product.Cat_Csv(line)
 
             product.Clear()
             product.Cut_Csv(line, "M001", "PC01")
 
-            Assert.Equal("M001|YU01|G01|Apple, ""Fuji""", product.s_com_member_id & "|" & product.s_login_user_id & "|" & product.s_shohin_cd & "|" & product.s_shohin_nm)
+            Assert.Equal("M001|YU01|G01|Apple ""Fuji"", red", product.s_com_member_id & "|" & product.s_login_user_id & "|" & product.s_shohin_cd & "|" & product.s_shohin_nm)
         End Using
     End Sub
 

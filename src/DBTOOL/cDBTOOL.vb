@@ -250,8 +250,8 @@ Namespace DBTOOL
 
                 ' bUni is the start and iwid the length of the current field; oute is how many
                 ' fields the current char closes. Each field is cut with one Substring, so the
-                ' quotes around a quoted field are left out, but a doubled quote inside it is kept
-                ' as both chars.
+                ' quotes around a quoted field are left out, and a doubled quote inside it becomes
+                ' one.
                 For ss = 0 To i_len - 1    ' 最初を探す
                     If s_push = 0 Then
                         If s_InRec.Substring(ss, 1) = "," Then
@@ -288,9 +288,16 @@ Namespace DBTOOL
                                 s_push = 0
                             Else
                                 ' Inside quotes, a quote ends the quoted part only when a comma
-                                ' follows or the line ends; otherwise it is kept as text. Commas
-                                ' inside "x,y" therefore stay in the field.
-                                If s_InRec.Substring(ss + 1, 1) = "," Then
+                                ' follows or the line ends; a doubled quote is one quote of the
+                                ' text, and any other quote is kept as text. Commas inside "x,y"
+                                ' therefore stay in the field.
+                                If s_InRec.Substring(ss + 1, 1) = """" Then
+                                    If bUni < 0 Then
+                                        bUni = ss
+                                    End If
+                                    iwid = iwid + 2
+                                    ss = ss + 1
+                                ElseIf s_InRec.Substring(ss + 1, 1) = "," Then
                                     s_push = 0
                                 Else
                                     If bUni < 0 Then
@@ -313,7 +320,7 @@ Namespace DBTOOL
                             If bUni < 0 Then
                                 s_naki(kpot) = ""
                             Else
-                                s_naki(kpot) = s_InRec.Substring(bUni, iwid)
+                                s_naki(kpot) = s_InRec.Substring(bUni, iwid).Replace("""""", """")
                             End If
                             kpot = kpot + 1
                         End If
