@@ -194,7 +194,8 @@ Public Class DbClass
 
                 'エラーメッセージ
                 MsgBox(ex.Message, , "例外発生004")
-                ret = -1
+                ' -100, as cDBTOOL gives for an exception, so callers tell a failed query from no rows.
+                ret = -100
 
             Finally
 

@@ -121,6 +121,10 @@ Public Class ExportTests
             Sub_Run(0, 1, 0, yp, "secret", csv)
             Assert.Contains("移行元|ゆうプリの設定がありません", t.Messages)
 
+            ' A user table without a column that the select names stops the run; it is no empty table.
+            TestSupport.Sql(Path.Combine(yp, "V4.1", "Database", "userdata.mdb"), "Insert Into MST_MYCOMP Values ('Y1', '1', '1'); Alter Table MST_USER Drop Column USER_KANA_NAME")
+            Sub_Run(0, 1, 0, yp, "secret", csv)
+
             Sub_Run(0, 1, 2, Path.Combine(t.Folder, "none"), "secret", csv)
             Assert.Contains("移行処理|移行元のデータベース設定がありません", t.Messages)
 
