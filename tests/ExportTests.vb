@@ -121,7 +121,7 @@ Public Class ExportTests
             Sub_Run(0, 1, 0, yp, "secret", csv)
             Assert.Contains("移行元|ゆうプリの設定がありません", t.Messages)
 
-            ' A user table without a column that the select names stops the run; it is no empty table.
+            ' A user table without a column that the select names stops the run instead of passing for an empty table.
             TestSupport.Sql(Path.Combine(yp, "V4.1", "Database", "userdata.mdb"), "Insert Into MST_MYCOMP Values ('Y1', '1', '1'); Alter Table MST_USER Drop Column USER_KANA_NAME")
             Sub_Run(0, 1, 0, yp, "secret", csv)
 
