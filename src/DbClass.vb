@@ -3,7 +3,6 @@ Imports Byd.Connection
 Imports Byd.Utility
 Imports jp.jp_post.LabelPrintClient.Z01I01V01.Connection
 Imports jp.jp_post.LabelPrintClient.Z01I01V01.Configuration
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
 
 Public Class DbClass
 
