@@ -411,12 +411,8 @@ Public Class DbHelper
     ''' シングルクォートをダブルシングルクォートに置換える
     ''' </summary>
     Private Shared Function ConvertSingleQuot(ByVal value As String) As String
-        Dim strOut As String = ""
-
         ' Both Access and SQL Server read a doubled quote as one literal quote, e.g. it's becomes
         ' it''s.
-        strOut = value.Replace("'", "''")
-
-        Return strOut
+        Return value.Replace("'", "''")
     End Function
 End Class

@@ -561,7 +561,6 @@ Public Class Form1
     ''' The layout changes only when the mode differs from the last one shown.
     ''' </summary>
     Private Sub RadioButton_iko_initdsp()
-        Dim i_sub As Int32 = 0
         Try
             If i_Form1_iko_dsp_kbn <> i_Form1_iko_kbn Then
                 If i_Form1_iko_kbn = 0 Then '移行元からゆうプリＲへ直接移行  
@@ -593,7 +592,7 @@ Public Class Form1
                     moto_csv_fold_id.Visible = True
                     Button_moto_csv_id.Visible = True
                 End If
-                i_sub = Moto_dsp()
+                Call Moto_dsp()
             End If
             i_Form1_iko_dsp_kbn = i_Form1_iko_kbn
 
@@ -901,7 +900,6 @@ Public Class Form1
         Dim m_BackColor As System.Drawing.Color
         Dim i_XMLTOOL_kbn As Int32
         Dim i_moto_kbn As Int32
-        Dim i_ret As Int32 = 0
 
         i_XMLTOOL_kbn = 0
         i_moto_kbn = 0

@@ -119,8 +119,6 @@ Module DORVETIX_Module
     End Function
 
     Public Sub Sub_Run_Init()
-        Dim i_ret As Integer
-        Dim s_file_fold_id As String = ""
 
         Dim cXMLTOOL As XMLTOOL.cXMLTOOL = Nothing
 
@@ -157,7 +155,6 @@ Module DORVETIX_Module
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生300")
-            i_ret = -1
         Finally
             If cXMLTOOL IsNot Nothing Then
                 cXMLTOOL.close()
@@ -219,7 +216,6 @@ Module DORVETIX_Module
     ''' <remarks></remarks>
     Public Sub Sub_Run_Init_com_member_nm(ByRef s_P_com_member_id As String, ByRef s_P_com_member_nm As String)
 
-        Dim i_ret As Integer
 
         Dim mThread_member_nm_mutex As New System.Threading.Mutex
         '再生中ですか,
@@ -259,7 +255,6 @@ Module DORVETIX_Module
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生302")
-            i_ret = -1
         Finally
             mThread_member_nm_mutex.Dispose()
         End Try

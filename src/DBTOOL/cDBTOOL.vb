@@ -218,7 +218,6 @@ Namespace DBTOOL
             Dim Ret As Integer = 0
 
             Dim s_push = 0
-            Dim i_push = 0
             Dim oute = 0
             Dim vote = 0
             Dim bUni = -1
@@ -226,19 +225,15 @@ Namespace DBTOOL
             Dim i_len = 0
 
             Dim kpot = 0
-            Dim ii As Integer
             ' Holds i_P_max+1 entries, since the VB bound is inclusive. Entries after the last
             ' field stay Nothing. This array replaces the caller's array.
             Dim s_naki(i_P_max) As String ' 内部配列項目数
 
-            Dim log_kpot As Integer = 0
 
             Try
                 Ret = 0
-                log_kpot = 0
 
                 kpot = 0
-                log_kpot = kpot
                 ' An empty line scans no chars and yields 0 fields.
                 i_len = s_InRec.Length
 
@@ -369,7 +364,6 @@ Namespace DBTOOL
         '-----------------------------
         Public Sub Check_su(ByRef s_P_item As String, ByVal i_P_def_su As Integer, ByVal i_P_min_su As Integer, ByVal i_P_max_su As Integer, ByVal i_P_ksu As Integer)
             Try
-                Dim i_item As Integer = 0
                 Dim d_su As Decimal = 0
 
                 If Decimal.TryParse(s_P_item, d_su) = False Then
@@ -388,8 +382,7 @@ Namespace DBTOOL
                 ' The value fits in an Integer here, and ToInt32 truncates toward zero, so "2.7"
                 ' gives "2". An overflow in the multiply shows a message and leaves s_P_item
                 ' unchanged.
-                i_item = Decimal.ToInt32(d_su)
-                s_P_item = i_item.ToString
+                s_P_item = Decimal.ToInt32(d_su).ToString
 
             Catch ex As Exception
                 MsgBox(ex.Message, , "例外発生111")
@@ -516,13 +509,7 @@ Namespace DBTOOL
         Public Function SUB_Unicode_lenght(ByVal s_P_item As String) As Integer
             Dim ss As Integer = 0
 
-            Dim Ret As Integer = -1
 
-            Dim s_push = 0
-            Dim i_push = 0
-            Dim oute = 0
-            Dim vote = 0
-            Dim bUni = 0
             Dim iwid = 0
             Dim s_string As String = ""
             Dim i_rec_len As Integer = 0
@@ -530,17 +517,11 @@ Namespace DBTOOL
 
             Try
 
-                s_push = 0
-                i_push = 0
-                oute = 0
-                vote = 0
-                bUni = 0
                 iwid = 0
                 s_string = ""
                 i_rec_len = 0
                 i_str_len = 0
 
-                bUni = 0
                 iwid = 0
                 ss = 0
                 While ss < s_P_item.Length
@@ -548,7 +529,6 @@ Namespace DBTOOL
                         GoTo RET0
                     End If
                     ss += i_rec_len
-                    bUni += i_rec_len
                     If i_str_len = 4 Then
                         iwid += 2
                     ElseIf i_str_len = 2 Then
@@ -577,11 +557,6 @@ RET0:
 
             Dim Ret As Integer = -1
 
-            Dim s_push = 0
-            Dim i_push = 0
-            Dim oute = 0
-            Dim vote = 0
-            Dim bUni = 0
             Dim iwid = 0
             Dim s_string As String = ""
             Dim i_str_len As Integer = 0
