@@ -431,17 +431,17 @@ s_Settings_Wr_exit:
                 If nodes.Current.Name = "System" Then
                     ' If System is missing, i_P_moto_kbn stays -1 and the check below fails. A
                     ' non-numeric value becomes 0 and passes.
-                    If Integer.TryParse(nodes.Current.Value.ToString(), i_P_moto_kbn) = False Then
+                    If Integer.TryParse(nodes.Current.Value, i_P_moto_kbn) = False Then
                         i_P_moto_kbn = 0
                     End If
                 End If
                 If nodes.Current.Name = "Fold" Then
-                    s_P_moto_fold_id = nodes.Current.Value.ToString()
+                    s_P_moto_fold_id = nodes.Current.Value
                 End If
                 If nodes.Current.Name = "password" Then
                     ' When the file was written by Sub_Run_moto_Settings_put, this value is the
                     ' asterisk mask, so only its length carries over.
-                    s_P_moto_password = nodes.Current.Value.ToString()
+                    s_P_moto_password = nodes.Current.Value
                 End If
             End While
             If i_P_moto_kbn < 0 Then
