@@ -193,8 +193,8 @@ Public Class DbClass
 
                 'エラーメッセージ
                 MsgBox(ex.Message, , "例外発生004")
-                ' -100, as cDBTOOL gives for an exception, so callers tell a failed query from no rows.
-                ret = -100
+                ' DB_NG, as cDBTOOL gives for an exception, so callers tell a failed query from no rows.
+                ret = DB_NG
 
             Finally
 

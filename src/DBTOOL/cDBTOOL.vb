@@ -45,9 +45,9 @@ Namespace DBTOOL
                 Ret = dbc.SqlExecuteNoQuery(s_P_sql)
             Catch ex As Exception
                 MsgBox(ex.Message, , "例外発生102")
-                ' -100 marks an exception. This includes a call after close or after a failed
+                ' DB_NG marks an exception. This includes a call after close or after a failed
                 ' constructor, when dbc is Nothing.
-                Return -100
+                Return DB_NG
             Finally
 
             End Try
@@ -61,7 +61,7 @@ Namespace DBTOOL
                 'データクリア
                 If db_P_data IsNot Nothing Then
                     ' Clear removes rows but keeps the columns. The function returns the row count
-                    ' on success, a negative inner result as it is, and -100 after an exception.
+                    ' on success, a negative inner result as it is, and DB_NG after an exception.
                     db_P_data.Clear()
                 End If
                 'SQL実行
@@ -71,7 +71,7 @@ Namespace DBTOOL
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message, , "例外発生103")
-                Return -100
+                Return DB_NG
             Finally
 
             End Try
@@ -124,7 +124,7 @@ Namespace DBTOOL
                 Ret = rows_P_Data.Count
             Catch ex As Exception
                 MsgBox(ex.Message, , "例外発生105")
-                Return -100
+                Return DB_NG
             Finally
 
             End Try
