@@ -191,7 +191,6 @@ s_Kotei_get_exit:
                 iRet = Sub_Settings_Copy()
             End If
 
-s_Kotei_wr_exit:
             Return iRet
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生164")
@@ -382,7 +381,6 @@ s_Sys_Kotei_Wr_exit:
             m_Run_Wr.Close()
 
             iRet = 0
-s_Settings_Wr_exit:
             Return iRet
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生166")
