@@ -608,28 +608,28 @@ Public Class Form1
     ''' mode.
     ''' </summary>
     Private Function Moto_dsp() As Int32
-        Dim i_XMLTOOL As XMLTOOL.cXMLTOOL
+        Dim cXMLTOOL As XMLTOOL.cXMLTOOL
         Dim i_kbn As Int32
-        Dim i_XMLTOOL_kbn As Int32 = 0
+        Dim i_Wr_kbn As Int32 = 0
         Dim s_fold_id As String = ""
         Dim s_password As String = ""
         Dim i_Moto_dsp As Int32 = 0
 
-        i_XMLTOOL = Nothing
+        cXMLTOOL = Nothing
         Try
             i_Moto_dsp = -1
             If RadioButton_iko_wr.Checked Then
-                i_XMLTOOL_kbn = 0
+                i_Wr_kbn = 0
             ElseIf RadioButton_iko_w.Checked Then
-                i_XMLTOOL_kbn = 1
+                i_Wr_kbn = 1
             Else
-                i_XMLTOOL_kbn = 2
+                i_Wr_kbn = 2
             End If
 
-            If i_XMLTOOL_kbn = 2 Then
-                i_XMLTOOL = New XMLTOOL.cXMLTOOL
+            If i_Wr_kbn = 2 Then
+                cXMLTOOL = New XMLTOOL.cXMLTOOL
 
-                i_Moto_dsp = i_XMLTOOL.Sub_Run_moto_Settings_get(i_kbn, s_fold_id, s_password, moto_csv_fold_id.Text)
+                i_Moto_dsp = cXMLTOOL.Sub_Run_moto_Settings_get(i_kbn, s_fold_id, s_password, moto_csv_fold_id.Text)
                 If i_Moto_dsp < 0 Then
                     Exit Try
                 End If
@@ -659,7 +659,7 @@ Public Class Form1
                     i_Form1_moto_dsp_kbn = -9
                     Call RadioButton_moto()
 
-                    i_Form1_iko_moto_dsp_kbn = i_XMLTOOL_kbn
+                    i_Form1_iko_moto_dsp_kbn = i_Wr_kbn
                 End If
                 Exit Try
             End If
@@ -840,11 +840,11 @@ Public Class Form1
     ''' </summary>
     Private Sub Sub_Button_run()
         Dim m_BackColor As System.Drawing.Color
-        Dim i_XMLTOOL_kbn As Int32
+        Dim i_Wr_kbn As Int32
         Dim i_moto_kbn As Int32
         Dim i_ret As Int32 = 0
 
-        i_XMLTOOL_kbn = 0
+        i_Wr_kbn = 0
         i_moto_kbn = 0
         Try
             m_BackColor = BackColor
@@ -858,11 +858,11 @@ Public Class Form1
             End If
 
             If RadioButton_iko_wr.Checked Then
-                i_XMLTOOL_kbn = 0
+                i_Wr_kbn = 0
             ElseIf RadioButton_iko_w.Checked Then
-                i_XMLTOOL_kbn = 1
+                i_Wr_kbn = 1
             Else
-                i_XMLTOOL_kbn = 2
+                i_Wr_kbn = 2
             End If
 
             If RadioButton_yp.Checked Then
@@ -882,7 +882,7 @@ Public Class Form1
             Call Sub_Form2_Run()
 
             '移行処理
-            Call Sub_Run(0, i_XMLTOOL_kbn, i_moto_kbn, moto_fold_id.Text.Trim(), moto_password.Text, moto_csv_fold_id.Text)
+            Call Sub_Run(0, i_Wr_kbn, i_moto_kbn, moto_fold_id.Text.Trim(), moto_password.Text, moto_csv_fold_id.Text)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生233")
@@ -898,17 +898,17 @@ Public Class Form1
     End Sub
     Private Sub Sub_Button_end_run()
         Dim m_BackColor As System.Drawing.Color
-        Dim i_XMLTOOL_kbn As Int32
+        Dim i_Wr_kbn As Int32
         Dim i_moto_kbn As Int32
 
-        i_XMLTOOL_kbn = 0
+        i_Wr_kbn = 0
         i_moto_kbn = 0
 
         Try
             m_BackColor = BackColor
 
             ' -1 for both kinds marks the call made on exit rather than a user-chosen mode.
-            i_XMLTOOL_kbn = -1
+            i_Wr_kbn = -1
             i_moto_kbn = -1
 
             Call Sub_Form1_Item_Enabled(False, 0)
@@ -917,7 +917,7 @@ Public Class Form1
             mThread_run_msg = ""
             Call Sub_Form2_Run()
 
-            Call Sub_Run(1, i_XMLTOOL_kbn, i_moto_kbn, moto_fold_id.Text.Trim(), moto_password.Text, moto_csv_fold_id.Text)
+            Call Sub_Run(1, i_Wr_kbn, i_moto_kbn, moto_fold_id.Text.Trim(), moto_password.Text, moto_csv_fold_id.Text)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生234")
@@ -962,15 +962,15 @@ Public Class Form1
     ''' <summary>
     ''' Kind 0 toggles only the run and end buttons. A positive kind also toggles the three groups.
     ''' </summary>
-    Private Sub Sub_Form1_Item_Enabled(ByVal i_Enabled As Boolean, ByVal i_P_inp_kbn As Integer)
+    Private Sub Sub_Form1_Item_Enabled(ByVal b_P_Enabled As Boolean, ByVal i_P_inp_kbn As Integer)
         Try
             If i_P_inp_kbn > 0 Then
-                GroupBox_iko.Enabled = i_Enabled
-                GroupBox_inp.Enabled = i_Enabled
-                GroupBox_sel.Enabled = i_Enabled
+                GroupBox_iko.Enabled = b_P_Enabled
+                GroupBox_inp.Enabled = b_P_Enabled
+                GroupBox_sel.Enabled = b_P_Enabled
             End If
-            Button_run.Enabled = i_Enabled
-            Button_end.Enabled = i_Enabled
+            Button_run.Enabled = b_P_Enabled
+            Button_end.Enabled = b_P_Enabled
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生238")
         Finally

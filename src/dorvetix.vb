@@ -32,7 +32,7 @@ Module DORVETIX_Module
     ''' <summary>
     ''' This fixed login user name is passed to the target tool for both migration and deletion.
     ''' </summary>
-    Private Const s_Const_IKo_stting_login_user_name As String = "移行用初期設定"
+    Private Const s_Const_Iko_setting_login_user_name As String = "移行用初期設定"
 
 
     Public s_moto_fold_id_YP As String = ""
@@ -133,19 +133,19 @@ Module DORVETIX_Module
 
             ' The candidate lists put the newer version first, so it is found before the older
             ' one when both are installed.
-            s_moto_fold_id_YP = Sub_Ford_shr(New String() {s_moto_fold_id_YP_ver4r1_0 _
+            s_moto_fold_id_YP = Sub_Fold_shr(New String() {s_moto_fold_id_YP_ver4r1_0 _
                                                            , s_moto_fold_id_YP_ver4r1_1 _
                                                            , s_moto_fold_id_YP_ver4r1_2 _
                                                            })
 
-            s_moto_fold_id_EB = Sub_Ford_shr(New String() {s_moto_fold_id_EB_ver2_0 _
+            s_moto_fold_id_EB = Sub_Fold_shr(New String() {s_moto_fold_id_EB_ver2_0 _
                                                            , s_moto_fold_id_EB_ver2_1 _
                                                            , s_moto_fold_id_EB_ver2_2 _
                                                            , s_moto_fold_id_EB_ver1_0 _
                                                            , s_moto_fold_id_EB_ver1_1 _
                                                            , s_moto_fold_id_EB_ver1_2 _
                                                            })
-            s_moto_fold_id_EP = Sub_Ford_shr(New String() {s_moto_fold_id_EP_ver2_0 _
+            s_moto_fold_id_EP = Sub_Fold_shr(New String() {s_moto_fold_id_EP_ver2_0 _
                                                            , s_moto_fold_id_EP_ver2_1 _
                                                            , s_moto_fold_id_EP_ver2_2 _
                                                            , s_moto_fold_id_EP_ver1_0 _
@@ -167,12 +167,12 @@ Module DORVETIX_Module
     ''' tried in array order, and for each candidate every drive is checked before moving on, so
     ''' earlier entries win.
     ''' </summary>
-    Private Function Sub_Ford_shr(ByVal s_P_fold() As String) As String
+    Private Function Sub_Fold_shr(ByVal s_P_fold() As String) As String
         Dim i_cnt_on As Integer
 
-        Sub_Ford_shr = ""
+        Sub_Fold_shr = ""
         Try
-            Sub_Ford_shr = ""
+            Sub_Fold_shr = ""
 
             For i_cnt_on = 0 To s_P_fold.Length - 1
                 ' A Nothing or empty candidate is skipped rather than matched against a bare
@@ -181,31 +181,31 @@ Module DORVETIX_Module
                     s_P_fold(i_cnt_on) = ""
                 End If
 
-                If Sub_Ford_shr = "" Then
+                If Sub_Fold_shr = "" Then
                     If s_P_fold(i_cnt_on) <> "" Then
                         For Each d As System.IO.DriveInfo In System.IO.DriveInfo.GetDrives()
                             '準備ができているか調べる
                             If d.IsReady AndAlso d.DriveType.ToString = "Fixed" _
                             AndAlso Directory.Exists(d.Name & s_P_fold(i_cnt_on)) Then
-                                Sub_Ford_shr = d.Name & s_P_fold(i_cnt_on)
+                                Sub_Fold_shr = d.Name & s_P_fold(i_cnt_on)
                                 Exit For
                             End If
                         Next
                     End If
                 End If
-                If Sub_Ford_shr <> "" Then
+                If Sub_Fold_shr <> "" Then
                     Exit For
                 End If
             Next
 
             ' If nothing is found, the path falls back to drive C: with the first candidate,
             ' even though that folder does not exist.
-            If Sub_Ford_shr = "" Then
-                Sub_Ford_shr = "C:\" & s_P_fold(0)
+            If Sub_Fold_shr = "" Then
+                Sub_Fold_shr = "C:\" & s_P_fold(0)
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生301")
-            Sub_Ford_shr = "C:\" & s_P_fold(0)
+            Sub_Fold_shr = "C:\" & s_P_fold(0)
         Finally
         End Try
     End Function
@@ -266,10 +266,10 @@ Module DORVETIX_Module
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub Sub_Member_nm_Get()
-        Dim ch_base As DBTOOL.cDBTOOL = Nothing
+        Dim cDBTOOL_saki As DBTOOL.cDBTOOL = Nothing
         Dim i_ret As Integer
-        Dim ch As TBL_TELMEVEX_T070MemberDic_Class = Nothing
-        Dim d As DataTable = Nothing
+        Dim cT070MemberDic As TBL_TELMEVEX_T070MemberDic_Class = Nothing
+        Dim dt_T070MemberDic As DataTable = Nothing
         Dim sb As New System.Text.StringBuilder()
         Dim cXMLTOOL As XMLTOOL.cXMLTOOL = Nothing
 
@@ -287,30 +287,30 @@ Module DORVETIX_Module
             Call cXMLTOOL.Sub_Settings_wr(-1)
 
 
-            ch_base = New DBTOOL.cDBTOOL(-1, 1, i_Run_saki_SQLType, s_Run_saki_file_id, "")
+            cDBTOOL_saki = New DBTOOL.cDBTOOL(-1, 1, i_Run_saki_SQLType, s_Run_saki_file_id, "")
             ' A file-based target (SqlType 0) whose file is missing leaves s_com_member_id
             ' empty. Sub_Run_Run and Sub_Run_Delete then stop with the "no member" message.
-            If ch_base.SqlType = 0 AndAlso Not System.IO.File.Exists(s_Run_saki_file_id) Then
+            If cDBTOOL_saki.SqlType = 0 AndAlso Not System.IO.File.Exists(s_Run_saki_file_id) Then
                 i_ret = -1
                 Exit Sub
             End If
 
-            ch = New TBL_TELMEVEX_T070MemberDic_Class(ch_base)
-            i_ret = ch.T070MemberDic_Select(d, ch_base.SqlType)
+            cT070MemberDic = New TBL_TELMEVEX_T070MemberDic_Class(cDBTOOL_saki)
+            i_ret = cT070MemberDic.T070MemberDic_Select(dt_T070MemberDic, cDBTOOL_saki.SqlType)
 
             If i_ret > 0 Then
-                ch.T070MemberDic_Get(d, 1)
-                s_com_member_id = ch.s_com_member_id
-                s_com_pc_id = ch.s_com_pc_id
+                cT070MemberDic.T070MemberDic_Get(dt_T070MemberDic, 1)
+                s_com_member_id = cT070MemberDic.s_com_member_id
+                s_com_pc_id = cT070MemberDic.s_com_pc_id
                 ' The display name is the member name, two spaces, then the PC name, e.g.
                 ' "Member  PC01".
                 sb.Length = 0
-                sb.Append(ch.s_com_member_nm)
+                sb.Append(cT070MemberDic.s_com_member_nm)
                 sb.Append("  ")
-                sb.Append(ch.s_com_pc_nm)
+                sb.Append(cT070MemberDic.s_com_pc_nm)
                 s_com_member_nm = sb.ToString
 
-                s_trd_stop_kbn = ch.s_trd_stop_kbn
+                s_trd_stop_kbn = cT070MemberDic.s_trd_stop_kbn
             Else
                 i_ret = -1
                 Exit Sub
@@ -320,15 +320,15 @@ Module DORVETIX_Module
             i_ret = -1
         Finally
             sb.Length = 0
-            If ch IsNot Nothing Then
-                ch.close()
+            If cT070MemberDic IsNot Nothing Then
+                cT070MemberDic.close()
             End If
-            If d IsNot Nothing Then
-                d.Dispose()
+            If dt_T070MemberDic IsNot Nothing Then
+                dt_T070MemberDic.Dispose()
             End If
 
-            If ch_base IsNot Nothing Then
-                ch_base.close()
+            If cDBTOOL_saki IsNot Nothing Then
+                cDBTOOL_saki.close()
             End If
             If cXMLTOOL IsNot Nothing Then
                 cXMLTOOL.close()
@@ -443,9 +443,9 @@ Module DORVETIX_Module
     ''' <remarks></remarks>
     Private Sub Sub_Run_Run()
 
-        Dim cYP_YP_TOOL As TELMEVEX_YP_TOOL_Class = Nothing
-        Dim cEb_YP_TOOL As TELMEVEX_EB_TOOL_Class = Nothing
-        Dim cEP_YP_TOOL As TELMEVEX_EP_TOOL_Class = Nothing
+        Dim cYP_TOOL As TELMEVEX_YP_TOOL_Class = Nothing
+        Dim cEB_TOOL As TELMEVEX_EB_TOOL_Class = Nothing
+        Dim cEP_TOOL As TELMEVEX_EP_TOOL_Class = Nothing
         Dim cTELMEVEX_TELMEVEX_TOOL As TELMEVEX_TELMEVEX_TOOL_Class = Nothing
         Dim cXMLTOOL As XMLTOOL.cXMLTOOL = Nothing
         Dim i_ret As Integer
@@ -507,10 +507,10 @@ Module DORVETIX_Module
                 Next
                 '１－２．tblmemberをゆうパックプリントRのmemberに書き込み
                 If i_Run_Moto_kbn = 0 Then
-                    If cYP_YP_TOOL Is Nothing Then
-                        cYP_YP_TOOL = New TELMEVEX_YP_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_file_id, s_Run_moto_password, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id)
+                    If cYP_TOOL Is Nothing Then
+                        cYP_TOOL = New TELMEVEX_YP_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_file_id, s_Run_moto_password, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id)
                     End If
-                    i_ret = cYP_YP_TOOL.Sub_Run_Moto_Yp_Put()
+                    i_ret = cYP_TOOL.Sub_Run_Moto_Yp_Put()
                     If i_ret >= 0 Then
                         ' The folder and password are kept for this source kind only when the
                         ' export returned zero or more.
@@ -518,20 +518,20 @@ Module DORVETIX_Module
                         s_moto_password_YP = s_Run_moto_password
                     End If
                 ElseIf i_Run_Moto_kbn = 1 Then
-                    If cEb_YP_TOOL Is Nothing Then
-                        cEb_YP_TOOL = New TELMEVEX_EB_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_file_id, s_Run_moto_password, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id)
+                    If cEB_TOOL Is Nothing Then
+                        cEB_TOOL = New TELMEVEX_EB_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_file_id, s_Run_moto_password, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id)
                     End If
-                    i_ret = cEb_YP_TOOL.Sub_Run_Moto_Eb_Put()
+                    i_ret = cEB_TOOL.Sub_Run_Moto_Eb_Put()
                     If i_ret >= 0 Then
                         s_moto_fold_id_EB = s_Run_moto_fold_id
                         s_moto_password_EB = s_Run_moto_password
                     End If
                 ElseIf i_Run_Moto_kbn = 2 Then
-                    If cEP_YP_TOOL Is Nothing Then
-                        cEP_YP_TOOL = New TELMEVEX_EP_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_file_id, s_Run_moto_password, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id)
+                    If cEP_TOOL Is Nothing Then
+                        cEP_TOOL = New TELMEVEX_EP_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_file_id, s_Run_moto_password, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id)
                     End If
 
-                    i_ret = cEP_YP_TOOL.Sub_Run_Moto_Ep_Put()
+                    i_ret = cEP_TOOL.Sub_Run_Moto_Ep_Put()
                     If i_ret >= 0 Then
                         s_moto_fold_id_EP = s_Run_moto_fold_id
                         s_moto_password_EP = s_Run_moto_password
@@ -563,7 +563,7 @@ Module DORVETIX_Module
             '移行先書き込み
             If i_Run_Wr_kbn = 0 OrElse i_Run_Wr_kbn = 2 Then
                 If cTELMEVEX_TELMEVEX_TOOL Is Nothing Then
-                    cTELMEVEX_TELMEVEX_TOOL = New TELMEVEX_TELMEVEX_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id, s_Const_IKo_stting_login_user_name, i_Iko_setting_pot, s_Iko_setting_com_member_id, s_Iko_setting_com_pc_id, s_Iko_setting_login_group_id, s_Iko_setting_login_user_id, s_Iko_setting_Bkup_fold_id)
+                    cTELMEVEX_TELMEVEX_TOOL = New TELMEVEX_TELMEVEX_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id, s_Const_Iko_setting_login_user_name, i_Iko_setting_pot, s_Iko_setting_com_member_id, s_Iko_setting_com_pc_id, s_Iko_setting_login_group_id, s_Iko_setting_login_user_id, s_Iko_setting_Bkup_fold_id)
                 End If
 
                 i_ret = cTELMEVEX_TELMEVEX_TOOL.Sub_Run_Saki_Get()
@@ -589,14 +589,14 @@ Module DORVETIX_Module
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生305")
             i_ret = -1
         Finally
-            If cYP_YP_TOOL IsNot Nothing Then
-                cYP_YP_TOOL.close()
+            If cYP_TOOL IsNot Nothing Then
+                cYP_TOOL.close()
             End If
-            If cEb_YP_TOOL IsNot Nothing Then
-                cEb_YP_TOOL.close()
+            If cEB_TOOL IsNot Nothing Then
+                cEB_TOOL.close()
             End If
-            If cEP_YP_TOOL IsNot Nothing Then
-                cEP_YP_TOOL.close()
+            If cEP_TOOL IsNot Nothing Then
+                cEP_TOOL.close()
             End If
             If cTELMEVEX_TELMEVEX_TOOL IsNot Nothing Then
                 cTELMEVEX_TELMEVEX_TOOL.close()
@@ -694,7 +694,7 @@ Module DORVETIX_Module
 
 
             If cTELMEVEX_TELMEVEX_TOOL Is Nothing Then
-                cTELMEVEX_TELMEVEX_TOOL = New TELMEVEX_TELMEVEX_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id, s_Const_IKo_stting_login_user_name, i_Iko_setting_pot, s_Iko_setting_com_member_id, s_Iko_setting_com_pc_id, s_Iko_setting_login_group_id, s_Iko_setting_login_user_id, s_Iko_setting_Bkup_fold_id)
+                cTELMEVEX_TELMEVEX_TOOL = New TELMEVEX_TELMEVEX_TOOL_Class(i_Run_Wr_kbn, s_com_member_id, s_com_pc_id, s_Run_moto_csv_fold_id, i_Run_saki_SQLType, s_Run_saki_file_id, s_Const_Iko_setting_login_user_name, i_Iko_setting_pot, s_Iko_setting_com_member_id, s_Iko_setting_com_pc_id, s_Iko_setting_login_group_id, s_Iko_setting_login_user_id, s_Iko_setting_Bkup_fold_id)
             End If
 
             ' Only the target side is touched here. No source or CSV files are read or

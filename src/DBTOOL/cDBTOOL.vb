@@ -217,17 +217,17 @@ Namespace DBTOOL
 
             Dim Ret As Integer = 0
 
-            Dim s_push = 0
-            Dim oute = 0
-            Dim vote = 0
-            Dim bUni = -1
+            Dim i_in_quote = 0
+            Dim i_close_cnt = 0
+            Dim i_close = 0
+            Dim i_field_start = -1
             Dim iwid = 0
             Dim i_len = 0
 
             Dim kpot = 0
             ' Holds i_P_max+1 entries, since the VB bound is inclusive. Entries after the last
             ' field stay Nothing. This array replaces the caller's array.
-            Dim s_naki(i_P_max) As String ' 内部配列項目数
+            Dim s_cut_item(i_P_max) As String ' 内部配列項目数
 
 
             Try
@@ -238,39 +238,39 @@ Namespace DBTOOL
                 i_len = s_InRec.Length
 
                 ss = 0
-                s_push = 0
-                bUni = -1
+                i_in_quote = 0
+                i_field_start = -1
                 iwid = 0
-                oute = 0
+                i_close_cnt = 0
 
-                ' bUni is the start and iwid the length of the current field; oute is how many
+                ' i_field_start is the start and iwid the length of the current field; i_close_cnt is how many
                 ' fields the current char closes. Each field is cut with one Substring, so the
                 ' quotes around a quoted field are left out, and a doubled quote inside it becomes
                 ' one.
                 For ss = 0 To i_len - 1    ' 最初を探す
-                    If s_push = 0 Then
+                    If i_in_quote = 0 Then
                         If s_InRec.Substring(ss, 1) = "," Then
                             ' A comma outside quotes closes one field. A comma as the last char
                             ' closes two, so "a,b," gives a, b and an empty field, count 3.
-                            oute = 1
+                            i_close_cnt = 1
                             If ss = i_len - 1 Then
-                                oute = oute + 1
+                                i_close_cnt = i_close_cnt + 1
                             End If
                         Else
                             If ss = i_len - 1 Then
-                                If bUni < 0 Then
-                                    bUni = ss
+                                If i_field_start < 0 Then
+                                    i_field_start = ss
                                 End If
                                 iwid += 1
-                                oute = 1
+                                i_close_cnt = 1
                             Else
                                 ' A quote opens quoted mode only when it is not the last char. A
                                 ' quote in the last position is kept as field text.
                                 If s_InRec.Substring(ss, 1) = """" Then
-                                    s_push = 1
+                                    i_in_quote = 1
                                 Else
-                                    If bUni < 0 Then
-                                        bUni = ss
+                                    If i_field_start < 0 Then
+                                        i_field_start = ss
                                     End If
                                     iwid = iwid + 1
                                 End If
@@ -279,55 +279,55 @@ Namespace DBTOOL
                     Else
                         If s_InRec.Substring(ss, 1) = """" Then
                             If ss = i_len - 1 Then
-                                oute = 1
-                                s_push = 0
+                                i_close_cnt = 1
+                                i_in_quote = 0
                             Else
                                 ' Inside quotes, a quote ends the quoted part only when a comma
                                 ' follows or the line ends; a doubled quote is one quote of the
                                 ' text, and any other quote is kept as text. Commas inside "x,y"
                                 ' therefore stay in the field.
                                 If s_InRec.Substring(ss + 1, 1) = """" Then
-                                    If bUni < 0 Then
-                                        bUni = ss
+                                    If i_field_start < 0 Then
+                                        i_field_start = ss
                                     End If
                                     iwid = iwid + 2
                                     ss = ss + 1
                                 ElseIf s_InRec.Substring(ss + 1, 1) = "," Then
-                                    s_push = 0
+                                    i_in_quote = 0
                                 Else
-                                    If bUni < 0 Then
-                                        bUni = ss
+                                    If i_field_start < 0 Then
+                                        i_field_start = ss
                                     End If
                                     iwid = iwid + 1
                                 End If
                             End If
                         Else
-                            If bUni < 0 Then
-                                bUni = ss
+                            If i_field_start < 0 Then
+                                i_field_start = ss
                             End If
                             iwid = iwid + 1
                         End If
                     End If
-                    For vote = 1 To oute
+                    For i_close = 1 To i_close_cnt
                         ' Fields past i_P_max are dropped while scanning goes on, and i_P_pot
                         ' counts only stored fields.
                         If kpot < i_P_max Then
-                            If bUni < 0 Then
-                                s_naki(kpot) = ""
+                            If i_field_start < 0 Then
+                                s_cut_item(kpot) = ""
                             Else
-                                s_naki(kpot) = s_InRec.Substring(bUni, iwid).Replace("""""", """")
+                                s_cut_item(kpot) = s_InRec.Substring(i_field_start, iwid).Replace("""""", """")
                             End If
                             kpot = kpot + 1
                         End If
-                        bUni = -1
+                        i_field_start = -1
                         iwid = 0
                     Next
-                    oute = 0
+                    i_close_cnt = 0
 
                 Next ss
                 ' s_P_Item and i_P_pot are set only after the whole line scans. On an exception,
                 ' such as Nothing input, they keep their old values and -1 is returned.
-                s_P_Item = s_naki
+                s_P_Item = s_cut_item
                 i_P_pot = kpot
             Catch ex As Exception
                 MsgBox(ex.Message, , "例外発生109")
@@ -468,7 +468,7 @@ Namespace DBTOOL
             End If
         End Sub
         '-----------------------------
-        Public Function SUB_Unicode_mult_substring(ByVal s_P_string As String, ByRef s_P_text() As String, ByVal s_P_text_max As Integer, ByVal s_P_text_char_min As Integer, ByVal s_P_text_char_max As Integer) As Integer
+        Public Function SUB_Unicode_mult_substring(ByVal s_P_string As String, ByRef s_P_text() As String, ByVal i_P_text_max As Integer, ByVal i_P_text_char_min As Integer, ByVal i_P_text_char_max As Integer) As Integer
             Dim Ret As Integer = -1
             Dim i_string_len As Integer = 0
             Dim i_text_char_length As Integer = 0
@@ -480,21 +480,21 @@ Namespace DBTOOL
                 ' Piece length is the total width divided by the piece count, rounded up, then
                 ' clamped to min and max. Example: width 120 over 3 pieces gives 40, raised to a
                 ' min of 50.
-                i_text_char_length = (i_string_len + s_P_text_max - 1) \ s_P_text_max
-                If i_text_char_length < s_P_text_char_min Then
-                    i_text_char_length = s_P_text_char_min
+                i_text_char_length = (i_string_len + i_P_text_max - 1) \ i_P_text_max
+                If i_text_char_length < i_P_text_char_min Then
+                    i_text_char_length = i_P_text_char_min
                 End If
-                If i_text_char_length > s_P_text_char_max Then
-                    i_text_char_length = s_P_text_char_max
+                If i_text_char_length > i_P_text_char_max Then
+                    i_text_char_length = i_P_text_char_max
                 End If
                 n = 0
                 ' n is passed by reference, so each piece starts where the previous one ended.
-                ' s_P_text must already hold s_P_text_max entries; a shorter array raises, shows a
+                ' s_P_text must already hold i_P_text_max entries; a shorter array raises, shows a
                 ' message and returns -1.
-                For i = 0 To s_P_text_max - 1
+                For i = 0 To i_P_text_max - 1
                     ' A piece can end a half-width unit short before a wide char, so the last
                     ' piece may run to the max and the text's end is not lost.
-                    If i = s_P_text_max - 1 Then i_text_char_length = s_P_text_char_max
+                    If i = i_P_text_max - 1 Then i_text_char_length = i_P_text_char_max
                     s_P_text(i) = SUB_Unicode_Substring(s_P_string, n, i_text_char_length)
                 Next
             Catch ex As Exception

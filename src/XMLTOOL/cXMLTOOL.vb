@@ -29,11 +29,11 @@ Public Class cXMLTOOL
             Dim iRet As Integer
             Dim s_Kotei_file_id As String
 
-            Dim s_Reg_Fild_id As String
+            Dim s_Reg_file_id As String
 
             iRet = 0
             s_Kotei_file_id = s_Run_saki_fold_id + "\Configuration\Settings.xml"
-            s_Reg_Fild_id = My.Application.Info.DirectoryPath + "\Configuration\Settings.xml"
+            s_Reg_file_id = My.Application.Info.DirectoryPath + "\Configuration\Settings.xml"
 
             'ローカル作成設定ファイルがない場合（通常ここに飛ぶことはない）
             If System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(s_Kotei_file_id)) = False Then
@@ -47,18 +47,18 @@ Public Class cXMLTOOL
             End If
 
 
-            If System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(s_Reg_Fild_id)) = False Then
-                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(s_Reg_Fild_id))
+            If System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(s_Reg_file_id)) = False Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(s_Reg_file_id))
             End If
             ' The copy overwrites any existing file, and the status reset below then applies only
             ' to the copy.
-            System.IO.File.Copy(s_Kotei_file_id, s_Reg_Fild_id, True)
+            System.IO.File.Copy(s_Kotei_file_id, s_Reg_file_id, True)
 
             Dim xdoc As New XmlDocument
             ' With no resolver, loading does not fetch external resources that the file
             ' references.
             xdoc.XmlResolver = Nothing
-            xdoc.Load(s_Reg_Fild_id)
+            xdoc.Load(s_Reg_file_id)
 
             Dim nav As XPath.XPathNavigator = xdoc.CreateNavigator
             Dim nodes As XPath.XPathNodeIterator
@@ -75,7 +75,7 @@ Public Class cXMLTOOL
                 End If
 
             End While
-            xdoc.Save(s_Reg_Fild_id)
+            xdoc.Save(s_Reg_file_id)
 s_Kotei_Copy_put_exit:
             Return iRet
         Catch ex As Exception
@@ -97,12 +97,12 @@ s_Kotei_Copy_put_exit:
             Dim nodes As XPath.XPathNodeIterator
 
 
-            Dim s_P_saki_AccessFile As String
-            Dim s_P_saki_SqlUserID As String
-            Dim s_P_saki_SqlPass As String
-            Dim s_P_saki_SqlDataSource As String
-            Dim s_P_saki_SqlCatalog As String
-            Dim s_P_saki_SQLType As String
+            Dim s_saki_AccessFile As String
+            Dim s_saki_SqlUserID As String
+            Dim s_saki_SqlPass As String
+            Dim s_saki_SqlDataSource As String
+            Dim s_saki_SqlCatalog As String
+            Dim s_saki_SQLType As String
 
             iRet = 0
 
@@ -128,47 +128,47 @@ s_Kotei_Copy_put_exit:
 
             nav = xdoc.CreateNavigator
             nodes = nav.Select("/SysSettings/*")
-            s_P_saki_SQLType = ""
-            s_P_saki_AccessFile = ""
-            s_P_saki_SqlUserID = ""
-            s_P_saki_SqlPass = ""
-            s_P_saki_SqlDataSource = ""
-            s_P_saki_SqlCatalog = ""
+            s_saki_SQLType = ""
+            s_saki_AccessFile = ""
+            s_saki_SqlUserID = ""
+            s_saki_SqlPass = ""
+            s_saki_SqlDataSource = ""
+            s_saki_SqlCatalog = ""
 
             While nodes.MoveNext
                 If nodes.Current.Name = "SQLType" Then
-                    s_P_saki_SQLType = nodes.Current.Value
+                    s_saki_SQLType = nodes.Current.Value
                 End If
                 If nodes.Current.Name = "AccessFile" Then
-                    s_P_saki_AccessFile = nodes.Current.Value
+                    s_saki_AccessFile = nodes.Current.Value
                 End If
                 If nodes.Current.Name = "SqlServerUserID" Then
-                    s_P_saki_SqlUserID = nodes.Current.Value
+                    s_saki_SqlUserID = nodes.Current.Value
                 End If
                 If nodes.Current.Name = "SqlServerPass" Then
-                    s_P_saki_SqlPass = nodes.Current.Value
+                    s_saki_SqlPass = nodes.Current.Value
                 End If
                 If nodes.Current.Name = "SqlServerDataSource" Then
-                    s_P_saki_SqlDataSource = nodes.Current.Value
+                    s_saki_SqlDataSource = nodes.Current.Value
                 End If
                 If nodes.Current.Name = "SqlServerCatalog" Then
-                    s_P_saki_SqlCatalog = nodes.Current.Value
+                    s_saki_SqlCatalog = nodes.Current.Value
                 End If
             End While
 
             ' An SQLType that is missing or not numeric falls back to 0, which means the Access
             ' file. Any nonzero value builds a SQL Server connection string instead.
-            If Integer.TryParse(s_P_saki_SQLType, i_P_saki_SQLTYPE) = False Then
+            If Integer.TryParse(s_saki_SQLType, i_P_saki_SQLTYPE) = False Then
                 i_P_saki_SQLTYPE = 0
             End If
 
             If i_P_saki_SQLTYPE = 0 Then
                 ' If AccessFile is absent, the returned path ends with a bare backslash.
-                s_P_saki_file_id = s_P_saki_fold_id + "\" + s_P_saki_AccessFile
+                s_P_saki_file_id = s_P_saki_fold_id + "\" + s_saki_AccessFile
                 GoTo s_Kotei_get_exit
             End If
 
-            s_P_saki_file_id = String.Format("Data Source ={0};persist security info=False;initial catalog={1};User ID={2};Password={3}", s_P_saki_SqlDataSource, s_P_saki_SqlCatalog, s_P_saki_SqlUserID, s_P_saki_SqlPass)
+            s_P_saki_file_id = String.Format("Data Source ={0};persist security info=False;initial catalog={1};User ID={2};Password={3}", s_saki_SqlDataSource, s_saki_SqlCatalog, s_saki_SqlUserID, s_saki_SqlPass)
 
 s_Kotei_get_exit:
             Return iRet
@@ -256,14 +256,14 @@ s_Sys_Kotei_Wr_exit:
     Public Function Sub_Run_moto_Settings_put(ByVal i_Run_Moto_kbn As Integer, ByVal s_Run_moto_fold_id As String, ByVal s_Run_moto_password As String, ByVal s_Run_moto_csv_fold_id As String) As Integer
         Try
             Dim iRet As Integer
-            Dim s_Run_moto_file_id As String
+            Dim s_Settings_file_id As String
             Dim m_Run_Wr As XmlTextWriter
             Dim s_get_datetime As String
             Dim s_password_hyouji As String
 
             iRet = 0
             m_Run_Wr = Nothing
-            s_Run_moto_file_id = ""
+            s_Settings_file_id = ""
             s_get_datetime = ""
 
             s_password_hyouji = ""
@@ -272,11 +272,11 @@ s_Sys_Kotei_Wr_exit:
             ' Catch block.
             s_password_hyouji = s_password_hyouji.PadLeft(s_Run_moto_password.Length, "*"c)
 
-            s_Run_moto_file_id = s_Run_moto_csv_fold_id + "\Settings.xml"
+            s_Settings_file_id = s_Run_moto_csv_fold_id + "\Settings.xml"
 
             ' This creates the file or overwrites an existing one, so any earlier Insert stamps
             ' are lost.
-            m_Run_Wr = New XmlTextWriter(s_Run_moto_file_id, System.Text.Encoding.UTF8)
+            m_Run_Wr = New XmlTextWriter(s_Settings_file_id, System.Text.Encoding.UTF8)
 
             m_Run_Wr.WriteStartDocument()
 
@@ -473,28 +473,28 @@ s_Setti_get_Exit:
     Public Function Sub_Run_Saki_Settings_put(ByVal s_P_Bkup_moto_csv_fold_id As String, ByVal s_P_Mast_id As String, ByRef i_P_iko_cnt As Integer) As Integer
         Try
             Dim iRet As Integer
-            Dim s_Run_moto_file_id As String
+            Dim s_Settings_file_id As String
 
             Dim s_Bkup_param_id As String
             Dim s_get_datetime As String
 
             iRet = 0
 
-            s_Run_moto_file_id = ""
+            s_Settings_file_id = ""
             s_Bkup_param_id = ""
             s_get_datetime = ""
 
-            s_Run_moto_file_id = s_P_Bkup_moto_csv_fold_id + "\Settings.xml"
+            s_Settings_file_id = s_P_Bkup_moto_csv_fold_id + "\Settings.xml"
 
             ' XMLデータファイルの存在チェック
-            If System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(s_Run_moto_file_id)) = False Then
+            If System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(s_Settings_file_id)) = False Then
                 MsgBox("ゆうプリＲの移行用設定フォルダがありません", MsgBoxStyle.OkOnly, "移行処理")
                 iRet = -1
                 GoTo Sub_Run_Saki_Settings_put_Exit
             End If
 
             ' XMLデータファイルの存在チェック
-            If System.IO.File.Exists(s_Run_moto_file_id) = False Then
+            If System.IO.File.Exists(s_Settings_file_id) = False Then
                 MsgBox("ゆうプリＲの移行用設定ファイルがありません", MsgBoxStyle.OkOnly, "移行処理")
                 iRet = -1
                 GoTo Sub_Run_Saki_Settings_put_Exit
@@ -502,7 +502,7 @@ s_Setti_get_Exit:
 
             Dim xdoc As New XmlDocument
             xdoc.XmlResolver = Nothing
-            xdoc.Load(s_Run_moto_file_id)
+            xdoc.Load(s_Settings_file_id)
 
             Dim nav As XPath.XPathNavigator = xdoc.CreateNavigator
             Dim nodes As XPath.XPathNodeIterator
@@ -529,7 +529,7 @@ s_Setti_get_Exit:
                     Exit While
                 End If
             End While
-            xdoc.Save(s_Run_moto_file_id)
+            xdoc.Save(s_Settings_file_id)
             iRet = 0
 Sub_Run_Saki_Settings_put_Exit:
             Return iRet
