@@ -4,8 +4,6 @@ Imports System.Xml.XPath
 Imports System.IO
 Imports System.Text
 Imports DORVETIX.DBTOOL
-Imports DORVETIX.Mprg_Class
-Imports DORVETIX.DenpyoUnq_Class
 
 ''' <summary>
 ''' Exports the source data into one folder as YPRUSER.csv, T070PdtMst.csv, T070CliMst.csv and
