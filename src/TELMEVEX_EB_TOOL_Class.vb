@@ -114,8 +114,6 @@ Public Class TELMEVEX_EB_TOOL_Class
         Dim cTELMEVEX_T070AtcMst As TBL_TELMEVEX_T070AtcMst_Class = Nothing
 
 
-        Dim i_Wr_cnt As Integer = 0 'データの件数        
-        Dim i_Wr_cnt1 As Integer = 0 'データの件数        
 
         cDBDonyu = Nothing
         cDBDonyu_saki = Nothing
@@ -433,7 +431,6 @@ Public Class TELMEVEX_EB_TOOL_Class
 
         Dim i_Wr_cnt1 As Integer 'データの件数
 
-        Dim i_Wr_cnt As Integer = 0
         i_Wr_cnt1 = 0
 
         Try
@@ -473,7 +470,6 @@ Public Class TELMEVEX_EB_TOOL_Class
     ''' <remarks></remarks>
     Sub Sub_Run_Moto_Eb_gb_donyukokyaku_TELMEVEX_USER_set(ByRef cEB_gb_donyukokyaku As TBL_EB_gb_donyukokyaku_Class, _
                                       ByRef cTELMEVEX_USER As TBL_TELMEVEX_USER_Class)
-        Dim i_wk As Integer = 0
 
         Try
 
@@ -639,7 +635,6 @@ Public Class TELMEVEX_EB_TOOL_Class
 
         Dim i_Wr_cnt1 As Integer 'データの件数
 
-        Dim i_Wr_cnt As Integer = 0
         i_Wr_cnt1 = 0
 
         Try
@@ -764,7 +759,6 @@ Public Class TELMEVEX_EB_TOOL_Class
 
         Dim i_Wr_cnt1 As Integer 'データの件数
 
-        Dim i_Wr_cnt As Integer = 0
         i_Wr_cnt1 = 0
 
         Try
@@ -826,7 +820,6 @@ Public Class TELMEVEX_EB_TOOL_Class
     Sub Sub_Run_Moto_Eb_mbNiokuri_T070CliMst_set(ByRef cEB_mbNiokuri As TBL_EB_mbNiokuri_Class, _
                                                  ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class)
         Dim i_wk As Integer = 0
-        Dim i_cnt As Integer = 0
         Dim i_lng() As Integer
         Dim s_key() As String
         Dim s_wk As String
@@ -1015,7 +1008,6 @@ Public Class TELMEVEX_EB_TOOL_Class
     Sub Sub_Run_Moto_Eb_mbOtodoke_T070CliMst_set(ByRef cEB_mbOtodoke As TBL_EB_mbOtodoke_Class, _
                                                  ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class)
         Dim i_wk As Integer = 0
-        Dim i_cnt As Integer = 0
         Dim i_lng() As Integer
         Dim s_key() As String
         Dim s_wk As String
@@ -1208,7 +1200,6 @@ Public Class TELMEVEX_EB_TOOL_Class
 
         Dim i_Wr_cnt1 As Integer 'データの件数
 
-        Dim i_Wr_cnt As Integer = 0
         i_Wr_cnt1 = 0
 
         Try
@@ -1310,7 +1301,6 @@ Public Class TELMEVEX_EB_TOOL_Class
 
         Dim i_Wr_cnt1 As Integer 'データの件数
 
-        Dim i_Wr_cnt As Integer = 0
         i_Wr_cnt1 = 0
 
         Try

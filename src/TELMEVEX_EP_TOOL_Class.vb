@@ -76,7 +76,6 @@ Public Class TELMEVEX_EP_TOOL_Class
     ''' <remarks></remarks>
     Public Function close() As Integer
 
-        Dim ret As Integer
 
         Try
 
@@ -85,10 +84,9 @@ Public Class TELMEVEX_EP_TOOL_Class
         Finally
             ' Finally runs after the Catch as well, so this function always returns 0, even
             ' when an exception was shown.
-            ret = 0
         End Try
 
-        Return ret
+        Return 0
     End Function
 
     ''' <summary>
@@ -503,7 +501,6 @@ Public Class TELMEVEX_EP_TOOL_Class
     ''' <remarks></remarks>
     Private Function Sub_ConnectionString_get(ByVal s_P_moto_file_id As String) As String
 
-        Dim icnt As Integer = 0
         Dim ret_s_ConnectionString As String = ""
 
         Try
@@ -527,7 +524,6 @@ Public Class TELMEVEX_EP_TOOL_Class
             ' On a load or parse error the message is shown and "" is returned, which the
             ' caller treats as a missing database.
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生703")
-            icnt = -1
         End Try
 
         Return ret_s_ConnectionString
@@ -555,7 +551,6 @@ Public Class TELMEVEX_EP_TOOL_Class
         ' UTF8Encoding(False) writes UTF-8 without a byte order mark.
         Dim Encoding_UTF8 As New UTF8Encoding(False)
         Dim cat_csv As String = ""
-        Dim i_Tran_cnt As Integer = 0
 
         Try
 
@@ -623,7 +618,6 @@ Exit_Try:
                                             , ByRef cTELMEVEX_USER As TBL_TELMEVEX_USER_Class _
                                             )
 
-        Dim i_Edit_ip_point As Integer = 0
 
         ' An exception here is shown but not passed on. The caller then still calls Cat_Csv
         ' and writes a line from whatever fields were set before the failure. The same holds
@@ -789,7 +783,6 @@ Exit_Try:
         Dim writer_csv As StreamWriter = Nothing
         Dim Encoding_UTF8 As New UTF8Encoding(False)
         Dim cat_csv As String = ""
-        Dim i_Tran_cnt As Integer = 0
 
         Try
 
@@ -941,7 +934,6 @@ Exit_Try:
         Dim writer_csv As StreamWriter = Nothing
         Dim Encoding_UTF8 As New UTF8Encoding(False)
         Dim cat_csv As String = ""
-        Dim i_Tran_cnt As Integer = 0
 
         Try
 
@@ -1027,15 +1019,7 @@ Exit_Try:
                                             , ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class _
                                             )
 
-        Dim i_Edit_ip_point As Integer = 0
-        Dim i_bunchi_point As Integer
-        Dim i_bunchi_ip_point As Integer
-        Dim s_bunchi_stock_headder() As String = Nothing
-        Dim s_bunchi_cat_headder As String = Nothing
-        Dim s_set_value As String = Nothing
 
-        i_bunchi_point = 0
-        i_bunchi_ip_point = 0
 
         Try
 
@@ -1137,15 +1121,7 @@ Exit_Try:
                                             , ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class _
                                             )
 
-        Dim i_Edit_ip_point As Integer = 0
-        Dim i_bunchi_point As Integer
-        Dim i_bunchi_ip_point As Integer
-        Dim s_bunchi_stock_headder() As String = Nothing
-        Dim s_bunchi_cat_headder As String = Nothing
-        Dim s_set_value As String = Nothing
 
-        i_bunchi_point = 0
-        i_bunchi_ip_point = 0
 
         Try
 
@@ -1256,7 +1232,6 @@ Exit_Try:
         Dim writer_csv As StreamWriter = Nothing
         Dim Encoding_UTF8 As New UTF8Encoding(False)
         Dim cat_csv As String = ""
-        Dim i_Tran_cnt As Integer = 0
 
         Try
 

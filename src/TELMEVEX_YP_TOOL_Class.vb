@@ -271,9 +271,7 @@ Public Class TELMEVEX_YP_TOOL_Class
         Dim cwSt As StreamWriter = Nothing
         Dim utf_enc As System.Text.UTF8Encoding
         Dim i As Integer
-        Dim i_roop_max As Integer = 0
         Dim s_wrt_data As String = ""
-        Dim imsg As Integer = 0
         Try
             ' The result stays -1 unless the loop runs to the end.
             Sub_Run_Moto_Yp_MST_USER_CSV_Put = -1
@@ -284,8 +282,7 @@ Public Class TELMEVEX_YP_TOOL_Class
                               "YPRUSER" & ".csv", False, utf_enc)
             ' DataTable rows are passed to MST_USER_Get with 1-based numbers, 1 to Rows.Count. An
             ' empty table gives an empty file, not an error.
-            i_roop_max = dt_P_MST_USER.Rows.Count
-            For i = 1 To i_roop_max
+            For i = 1 To dt_P_MST_USER.Rows.Count
                 cYP_MST_USER.MST_USER_Get(dt_P_MST_USER, i)
                 '----------------------------------------------------------------------------
                 '   ユーザーマスタ
@@ -310,7 +307,6 @@ Public Class TELMEVEX_YP_TOOL_Class
 
     Public Sub Sub_Run_Moto_Yp_MST_USER_TELMEVEX_USER_set(ByRef cYP_MST_USER As TBL_YP_MST_USER_Class, _
                                               ByRef cTELMEVEX_USER As TBL_TELMEVEX_USER_Class)
-        Dim i As Integer = 0
         Try
             ' The same object is reused for every row, so it is cleared first to keep the previous
             ' row's values out of this one.
@@ -604,16 +600,13 @@ Public Class TELMEVEX_YP_TOOL_Class
         Dim cwSt As StreamWriter = Nothing
         Dim utf_enc As System.Text.UTF8Encoding
         Dim i As Integer
-        Dim i_roop_max As Integer = 0
         Dim s_wrt_data As String = ""
-        Dim imsg As Integer = 0
         Try
             Sub_Run_Moto_Yp_MST_GOODS_CSV_Put = -1
             utf_enc = New System.Text.UTF8Encoding(False)
             cwSt = New StreamWriter(s_Run_moto_csv_fold_id & "\" & _
                               "T070PdtMst" & ".csv", False, utf_enc)
-            i_roop_max = dt_YP_MST_GOODS.Rows.Count
-            For i = 1 To i_roop_max
+            For i = 1 To dt_YP_MST_GOODS.Rows.Count
                 cYP_MST_GOODS.MST_GOODS_Get(dt_YP_MST_GOODS, i)
                 '----------------------------------------------------------------------------
                 '   商品マスタ
@@ -725,16 +718,13 @@ Public Class TELMEVEX_YP_TOOL_Class
         Dim cwSt As StreamWriter = Nothing
         Dim utf_enc As System.Text.UTF8Encoding
         Dim i As Integer
-        Dim i_roop_max As Integer = 0
         Dim s_wrt_data As String = ""
-        Dim imsg As Integer = 0
         Try
             Sub_Run_Moto_Yp_MST_CUST_CSV_Put = -1
             utf_enc = New System.Text.UTF8Encoding(False)
             cwSt = New StreamWriter(s_Run_moto_csv_fold_id & "\" & _
                               "T070CliMst" & ".csv", False, utf_enc)
-            i_roop_max = dt_YP_MST_CUST.Rows.Count
-            For i = 1 To i_roop_max
+            For i = 1 To dt_YP_MST_CUST.Rows.Count
                 cYP_MST_CUST.MST_CUST_Get(dt_YP_MST_CUST, i)
                 '----------------------------------------------------------------------------
                 '   顧客マスタ
