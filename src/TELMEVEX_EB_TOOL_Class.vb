@@ -83,8 +83,8 @@ Public Class TELMEVEX_EB_TOOL_Class
         Dim i_ret As Integer = 0
         Dim i_ret1 As Integer = 0
 
-        Dim cDBDonyu As DBTOOL.cDBTOOL = Nothing
-        Dim cDBDonyu_saki As DBTOOL.cDBTOOL = Nothing
+        Dim cDBTOOL_moto As DBTOOL.cDBTOOL = Nothing
+        Dim cDBTOOL_saki As DBTOOL.cDBTOOL = Nothing
 
         Dim cEB_gb_donyu As TBL_EB_gb_donyu_Class = Nothing
         Dim dt_EB_gb_donyu As DataTable = Nothing
@@ -115,8 +115,8 @@ Public Class TELMEVEX_EB_TOOL_Class
 
 
 
-        cDBDonyu = Nothing
-        cDBDonyu_saki = Nothing
+        cDBTOOL_moto = Nothing
+        cDBTOOL_saki = Nothing
 
         cEB_gb_donyu = Nothing
         dt_EB_gb_donyu = Nothing
@@ -170,11 +170,11 @@ Public Class TELMEVEX_EB_TOOL_Class
 
             ' Source connection built with the password. The destination connection only backs the
             ' T070/USER record classes that format the CSV lines.
-            cDBDonyu = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, 0, 0, s_Run_moto_file_id.Trim, s_Run_moto_password)
+            cDBTOOL_moto = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, 0, 0, s_Run_moto_file_id.Trim, s_Run_moto_password)
 
-            cDBDonyu_saki = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, 1, i_Run_saki_SQLType, s_Run_saki_file_id, "")
+            cDBTOOL_saki = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, 1, i_Run_saki_SQLType, s_Run_saki_file_id, "")
 
-            cEB_gb_donyu = New TBL_EB_gb_donyu_Class(cDBDonyu)
+            cEB_gb_donyu = New TBL_EB_gb_donyu_Class(cDBTOOL_moto)
             mThread_run_msg = "E-発行business 出力中[1/7] 導入台帳"
             ' Select results: -100 or below is an error, and 1 or more means rows are present. The
             ' setup table is the exception, where 0 or below also aborts because the export needs
@@ -211,8 +211,8 @@ Public Class TELMEVEX_EB_TOOL_Class
                 Exit Try
             End If
 
-            cEB_gb_donyukokyaku = New TBL_EB_gb_donyukokyaku_Class(cDBDonyu)
-            cTELMEVEX_USER = New TBL_TELMEVEX_USER_Class(cDBDonyu_saki)
+            cEB_gb_donyukokyaku = New TBL_EB_gb_donyukokyaku_Class(cDBTOOL_moto)
+            cTELMEVEX_USER = New TBL_TELMEVEX_USER_Class(cDBTOOL_saki)
             mThread_run_msg = "E-発行business 出力中[2/7] 導入顧客"
             i_ret = cEB_gb_donyukokyaku.gb_donyukokyaku_Select(dt_EB_gb_donyukokyaku) '導入
             If i_ret <= -100 Then
@@ -238,8 +238,8 @@ Public Class TELMEVEX_EB_TOOL_Class
                 Exit Try
             End If
 
-            cEB_mbHinmei = New TBL_EB_mbHinmei_Class(cDBDonyu)
-            cTELMEVEX_T070PdtMst = New TBL_TELMEVEX_T070PdtMst_Class(cDBDonyu_saki)
+            cEB_mbHinmei = New TBL_EB_mbHinmei_Class(cDBTOOL_moto)
+            cTELMEVEX_T070PdtMst = New TBL_TELMEVEX_T070PdtMst_Class(cDBTOOL_saki)
             mThread_run_msg = "E-発行business 出力中[3/7] 商品"
             i_ret = cEB_mbHinmei.mbHinmei_Select_Com(dt_EB_mbHinmei) '商品Master
             If i_ret <= -100 Then
@@ -264,8 +264,8 @@ Public Class TELMEVEX_EB_TOOL_Class
                 Exit Try
             End If
 
-            cEB_mbNiokuri = New TBL_EB_mbNiokuri_Class(cDBDonyu)
-            cTELMEVEX_T070CliMst = New TBL_TELMEVEX_T070CliMst_Class(cDBDonyu_saki)
+            cEB_mbNiokuri = New TBL_EB_mbNiokuri_Class(cDBTOOL_moto)
+            cTELMEVEX_T070CliMst = New TBL_TELMEVEX_T070CliMst_Class(cDBTOOL_saki)
 
             mThread_run_msg = "E-発行business 出力中[4/7] 荷送人"
             i_ret = cEB_mbNiokuri.mbNiokuri_Select_Com(dt_EB_mbNiokuri) '荷送人
@@ -284,7 +284,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             If i_ret >= 0 Then
                 ' Both tables are read before anything is written, because one routine writes them
                 ' into the same file.
-                cEB_mbOtodoke = New TBL_EB_mbOtodoke_Class(cDBDonyu)
+                cEB_mbOtodoke = New TBL_EB_mbOtodoke_Class(cDBTOOL_moto)
                 mThread_run_msg = "E-発行business 出力中[5/7] お届け先"
                 i_ret1 = cEB_mbOtodoke.mbOtodoke_Select_Com(dt_EB_mbOtodoke) 'お届け先
                 If i_ret1 <= -100 Then
@@ -313,8 +313,8 @@ Public Class TELMEVEX_EB_TOOL_Class
                 Exit Try
             End If
 
-            cEB_mbGroup = New TBL_EB_mbGroup_Class(cDBDonyu)
-            cTELMEVEX_T070GrpDlivryPlcMst = New TBL_TELMEVEX_T070GrpDlivryPlcMst_Class(cDBDonyu_saki)
+            cEB_mbGroup = New TBL_EB_mbGroup_Class(cDBTOOL_moto)
+            cTELMEVEX_T070GrpDlivryPlcMst = New TBL_TELMEVEX_T070GrpDlivryPlcMst_Class(cDBTOOL_saki)
 
             mThread_run_msg = "E-発行business 出力中[6/7] グループ"
             i_ret = cEB_mbGroup.mbGroup_Select_Com(dt_EB_mbGroup) 'グループ
@@ -340,8 +340,8 @@ Public Class TELMEVEX_EB_TOOL_Class
                 Exit Try
             End If
 
-            cEB_mbKiji = New TBL_EB_mbKiji_Class(cDBDonyu)
-            cTELMEVEX_T070AtcMst = New TBL_TELMEVEX_T070AtcMst_Class(cDBDonyu_saki)
+            cEB_mbKiji = New TBL_EB_mbKiji_Class(cDBTOOL_moto)
+            cTELMEVEX_T070AtcMst = New TBL_TELMEVEX_T070AtcMst_Class(cDBTOOL_saki)
             mThread_run_msg = "E-発行business 出力中[7/7] 記事"
             i_ret = cEB_mbKiji.mbKiji_Select_Com(dt_EB_mbKiji) '記事
             If i_ret <= -100 Then
@@ -404,9 +404,9 @@ Public Class TELMEVEX_EB_TOOL_Class
             If dt_EB_mbKiji IsNot Nothing Then dt_EB_mbKiji.Dispose()
             If cTELMEVEX_T070AtcMst IsNot Nothing Then cTELMEVEX_T070AtcMst.close()
 
-            If cDBDonyu IsNot Nothing Then cDBDonyu.close()
+            If cDBTOOL_moto IsNot Nothing Then cDBTOOL_moto.close()
 
-            If cDBDonyu_saki IsNot Nothing Then cDBDonyu_saki.close()
+            If cDBTOOL_saki IsNot Nothing Then cDBTOOL_saki.close()
 
         End Try
         Return i_ret
@@ -821,12 +821,12 @@ Public Class TELMEVEX_EB_TOOL_Class
                                                  ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class)
         Dim i_wk As Integer = 0
         Dim i_lng() As Integer
-        Dim s_key() As String
+        Dim s_cut_str() As String
         Dim s_wk As String
         Dim s_wk1 As String
 
         Dim as_out() As String = Nothing
-        s_key = Nothing
+        s_cut_str = Nothing
         s_wk = Nothing
         s_wk1 = Nothing
         Dim i_lng1 As Integer = 0
@@ -854,16 +854,16 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' "BT15" in the one T070CliMst.csv.
             cTELMEVEX_T070CliMst.s_kokyaku_long_seq = s_Eb_Add_CUST_LONG_CODE + s_Eb_Add_CUST_LONG_COD_mbNiokuri + cEB_mbNiokuri.s_clnt_seq.Trim
 
-            ReDim s_key(1)
+            ReDim s_cut_str(1)
             ReDim as_out(1)
             ReDim i_lng(1)
 
             '名称
-            s_key(0) = cEB_mbNiokuri.s_clntbumonnm_knj.Trim
-            s_key(1) = cEB_mbNiokuri.s_clnt_nm.Trim
+            s_cut_str(0) = cEB_mbNiokuri.s_clntbumonnm_knj.Trim
+            s_cut_str(1) = cEB_mbNiokuri.s_clnt_nm.Trim
 
             For i_wk = 0 To as_out.Length - 1
-                as_out(i_wk) = s_key(i_wk)
+                as_out(i_wk) = s_cut_str(i_wk)
 
                 i_lng(i_wk) = cEB_mbNiokuri.ccDbtool.SUB_Unicode_lenght(as_out(i_wk).Trim)
             Next i_wk
@@ -880,15 +880,15 @@ Public Class TELMEVEX_EB_TOOL_Class
             Else
                 ' A fresh array gives empty slots, so nothing from the name parts above can remain
                 ' in a slot that the split does not fill.
-                ReDim s_key(1)
+                ReDim s_cut_str(1)
 
                 '行最後の文字が全角限定 2017.09.11
-                cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(as_out(0).Trim + as_out(1).Trim, s_key, 2, 12, 25)
+                cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(as_out(0).Trim + as_out(1).Trim, s_cut_str, 2, 12, 25)
                 '一行目
-                cTELMEVEX_T070CliMst.s_kokyaku1_nm = s_key(0)
+                cTELMEVEX_T070CliMst.s_kokyaku1_nm = s_cut_str(0)
 
                 '二行目
-                cTELMEVEX_T070CliMst.s_kokyaku2_nm = s_key(1)
+                cTELMEVEX_T070CliMst.s_kokyaku2_nm = s_cut_str(1)
             End If
 
 
@@ -918,24 +918,24 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' rest uses this layout, while a rest of 45 falls to the three-way split below. When
             ' i_lng1 is over 20, i_lng2 stays at the 0 set above and AndAlso does not read it.
             If i_lng1 <= 20 AndAlso i_lng2 <= 40 Then
-                ReDim s_key(1)
-                ' The piece count passed here must match the slots in s_key. ReDim s_key(1) gives
-                ' 2 slots for a count of 2, and ReDim s_key(2) gives 3 slots for a count of 3.
+                ReDim s_cut_str(1)
+                ' The piece count passed here must match the slots in s_cut_str. ReDim s_cut_str(1) gives
+                ' 2 slots for a count of 2, and ReDim s_cut_str(2) gives 3 slots for a count of 3.
                 ' Change the ReDim and the count together.
-                cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(s_wk1, s_key, 2, 12, 25)
+                cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(s_wk1, s_cut_str, 2, 12, 25)
                 cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_wk
-                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_key(0)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_key(1)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_cut_str(0)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_cut_str(1)
             Else
                 ' Fallback: drop the full-width space and split the whole address over three
                 ' lines.
-                ReDim s_key(2)
+                ReDim s_cut_str(2)
                 s_wk = cEB_mbNiokuri.s_clntken_name.Trim + cEB_mbNiokuri.s_clntsiku_name.Trim
 
-                cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(s_wk + s_wk1, s_key, 3, 12, 25)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_key(0)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_key(1)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_key(2)
+                cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(s_wk + s_wk1, s_cut_str, 3, 12, 25)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_cut_str(0)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_cut_str(1)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_cut_str(2)
             End If
 
             cTELMEVEX_T070CliMst.s_kokyaku_tel = cEB_mbNiokuri.s_clnt_tel
@@ -1009,12 +1009,12 @@ Public Class TELMEVEX_EB_TOOL_Class
                                                  ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class)
         Dim i_wk As Integer = 0
         Dim i_lng() As Integer
-        Dim s_key() As String
+        Dim s_cut_str() As String
         Dim s_wk As String
         Dim s_wk1 As String
 
         Dim as_out() As String = Nothing
-        s_key = Nothing
+        s_cut_str = Nothing
         s_wk = Nothing
         s_wk1 = Nothing
         Dim i_lng1 As Integer = 0
@@ -1042,15 +1042,15 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' must change together.
             cTELMEVEX_T070CliMst.s_kokyaku_long_seq = s_Eb_Add_CUST_LONG_CODE + s_Eb_Add_CUST_LONG_COD_mbOtodoke + cEB_mbOtodoke.s_ship_seq.Trim
 
-            ReDim s_key(1)
+            ReDim s_cut_str(1)
             ReDim as_out(1)
             ReDim i_lng(1)
 
             '名称
-            s_key(0) = cEB_mbOtodoke.s_shipbumonnm_knj.Trim
-            s_key(1) = cEB_mbOtodoke.s_ship_nm.Trim
+            s_cut_str(0) = cEB_mbOtodoke.s_shipbumonnm_knj.Trim
+            s_cut_str(1) = cEB_mbOtodoke.s_ship_nm.Trim
             For i_wk = 0 To as_out.Length - 1
-                as_out(i_wk) = s_key(i_wk)
+                as_out(i_wk) = s_cut_str(i_wk)
 
                 i_lng(i_wk) = cEB_mbOtodoke.ccDbtool.SUB_Unicode_lenght(as_out(i_wk).Trim)
             Next i_wk
@@ -1064,16 +1064,16 @@ Public Class TELMEVEX_EB_TOOL_Class
                 '二行目
                 cTELMEVEX_T070CliMst.s_kokyaku2_nm = as_out(1).Trim
             Else
-                ReDim s_key(1)
+                ReDim s_cut_str(1)
 
                 '行最後の文字が全角限定 2017.09.11
-                cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(as_out(0).Trim + as_out(1).Trim, s_key, 2, 12, 25)
+                cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(as_out(0).Trim + as_out(1).Trim, s_cut_str, 2, 12, 25)
 
                 '一行目
-                cTELMEVEX_T070CliMst.s_kokyaku1_nm = s_key(0)
+                cTELMEVEX_T070CliMst.s_kokyaku1_nm = s_cut_str(0)
 
                 '二行目
-                cTELMEVEX_T070CliMst.s_kokyaku2_nm = s_key(1)
+                cTELMEVEX_T070CliMst.s_kokyaku2_nm = s_cut_str(1)
             End If
 
             '----------------------------------------------------------
@@ -1101,22 +1101,22 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' and three. Otherwise everything is joined without the space and cut into three
             ' pieces.
             If i_lng1 <= 20 AndAlso i_lng2 <= 40 Then
-                ReDim s_key(1)
-                ' The piece count must match the slots in s_key: 2 here after ReDim s_key(1), and
-                ' 3 in the other branch after ReDim s_key(2).
-                cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(s_wk1, s_key, 2, 12, 25)
+                ReDim s_cut_str(1)
+                ' The piece count must match the slots in s_cut_str: 2 here after ReDim s_cut_str(1), and
+                ' 3 in the other branch after ReDim s_cut_str(2).
+                cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(s_wk1, s_cut_str, 2, 12, 25)
                 cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_wk
-                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_key(0)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_key(1)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_cut_str(0)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_cut_str(1)
             Else
-                ReDim s_key(2)
+                ReDim s_cut_str(2)
                 s_wk = cEB_mbOtodoke.s_shipken_name.Trim + cEB_mbOtodoke.s_shipsiku_name.Trim
 
 
-                cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(s_wk + s_wk1, s_key, 3, 12, 25)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_key(0)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_key(1)
-                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_key(2)
+                cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(s_wk + s_wk1, s_cut_str, 3, 12, 25)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_cut_str(0)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_cut_str(1)
+                cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_cut_str(2)
             End If
 
             cTELMEVEX_T070CliMst.s_kokyaku_tel = cEB_mbOtodoke.s_ship_tel

@@ -74,13 +74,13 @@ Public Class TELMEVEX_YP_TOOL_Class
     '　機能：ゆうプリの出力処理
     '----------------------------------------------------------------------------------------------------------------------------------------
     Public Function Sub_Run_Moto_Yp_Put() As Integer
-        Dim ccYPRDBTOOL As DBTOOL.cDBTOOL = Nothing
-        Dim ccSQLITE1DBTOOL As DBTOOL.cDBTOOL = Nothing
+        Dim ccDBTOOL_moto As DBTOOL.cDBTOOL = Nothing
+        Dim ccDBTOOL_saki As DBTOOL.cDBTOOL = Nothing
         Dim cYP_MST_MYCOMP As TBL_YP_MST_MYCOMP_Class = Nothing
         Dim dt_YP_MST_MYCOMP As DataTable = Nothing
         Dim cYP_MST_USER As TBL_YP_MST_USER_Class = Nothing
         Dim dt_YP_MST_USER As DataTable = Nothing
-        Dim cYP_TELMEVEX_MST_USER As TBL_TELMEVEX_USER_Class = Nothing
+        Dim cTELMEVEX_USER As TBL_TELMEVEX_USER_Class = Nothing
         Dim cYP_MST_GOODS As TBL_YP_MST_GOODS_Class = Nothing
         Dim dt_YP_MST_GOODS As DataTable = Nothing
         Dim cTELMEVEX_T070PdtMst As TBL_TELMEVEX_T070PdtMst_Class = Nothing
@@ -110,13 +110,13 @@ Public Class TELMEVEX_YP_TOOL_Class
             ' DB
             '------------------------------------------------------------------------------------------------
             ' 移行元
-            ccYPRDBTOOL = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, _
+            ccDBTOOL_moto = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, _
                                             0, _
                                             0, _
                                             s_Run_moto_file_id.Trim, _
                                             s_Run_moto_password)
             ' 移行先
-            ccSQLITE1DBTOOL = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, _
+            ccDBTOOL_saki = New DBTOOL.cDBTOOL(i_Run_Wr_kbn, _
                                             1, _
                                             i_Run_saki_SQLType, _
                                             s_Run_saki_file_id, _
@@ -124,7 +124,7 @@ Public Class TELMEVEX_YP_TOOL_Class
             '------------------------------------------------------------------------------------------------
             'YPRマイコンマスタ
             '------------------------------------------------------------------------------------------------
-            cYP_MST_MYCOMP = New TBL_YP_MST_MYCOMP_Class(ccYPRDBTOOL)
+            cYP_MST_MYCOMP = New TBL_YP_MST_MYCOMP_Class(ccDBTOOL_moto)
             mThread_run_msg = "ゆうプリ 出力中[1/4] 共通設定"
             i_ret = cYP_MST_MYCOMP.MST_MYCOMP_Select(dt_YP_MST_MYCOMP)
             ' A select result of -100 or lower ends the run without another message here. Zero or
@@ -143,10 +143,10 @@ Public Class TELMEVEX_YP_TOOL_Class
             '------------------------------------------------------------------------------------------------
             'ユーザーマスタ
             '------------------------------------------------------------------------------------------------
-            cYP_MST_USER = New TBL_YP_MST_USER_Class(ccYPRDBTOOL)
+            cYP_MST_USER = New TBL_YP_MST_USER_Class(ccDBTOOL_moto)
             ' The destination objects are built on the destination DB. In this class they are only
             ' filled and turned into CSV lines.
-            cYP_TELMEVEX_MST_USER = New TBL_TELMEVEX_USER_Class(ccSQLITE1DBTOOL)
+            cTELMEVEX_USER = New TBL_TELMEVEX_USER_Class(ccDBTOOL_saki)
 
             mThread_run_msg = "ゆうプリ 出力中[2/4] ユーザー"
             i_ret = cYP_MST_USER.MST_USER_Select(dt_YP_MST_USER)
@@ -156,7 +156,7 @@ Public Class TELMEVEX_YP_TOOL_Class
             ' With no users, or a select result between -99 and 0, no YPRUSER.csv is written and
             ' the run goes on.
             If i_ret > 0 Then
-                i_ret = Sub_Run_Moto_Yp_MST_USER_CSV_Put(cYP_MST_USER, dt_YP_MST_USER, cYP_TELMEVEX_MST_USER)
+                i_ret = Sub_Run_Moto_Yp_MST_USER_CSV_Put(cYP_MST_USER, dt_YP_MST_USER, cTELMEVEX_USER)
                 If i_ret < 0 Then
                     Return (-1)
                 End If
@@ -165,8 +165,8 @@ Public Class TELMEVEX_YP_TOOL_Class
             '------------------------------------------------------------------------------------------------
             '商品マスタ
             '------------------------------------------------------------------------------------------------
-            cYP_MST_GOODS = New TBL_YP_MST_GOODS_Class(ccYPRDBTOOL)
-            cTELMEVEX_T070PdtMst = New TBL_TELMEVEX_T070PdtMst_Class(ccSQLITE1DBTOOL)
+            cYP_MST_GOODS = New TBL_YP_MST_GOODS_Class(ccDBTOOL_moto)
+            cTELMEVEX_T070PdtMst = New TBL_TELMEVEX_T070PdtMst_Class(ccDBTOOL_saki)
 
             mThread_run_msg = "ゆうプリ 出力中[3/4] 商品"
             ' Any METHOD_GOODS value other than "1" or "2" runs no select and leaves i_ret as the
@@ -191,8 +191,8 @@ Public Class TELMEVEX_YP_TOOL_Class
             '------------------------------------------------------------------------------------------------
             '顧客マスタ
             '------------------------------------------------------------------------------------------------
-            cYP_MST_CUST = New TBL_YP_MST_CUST_Class(ccYPRDBTOOL)
-            cTELMEVEX_T070CliMst = New TBL_TELMEVEX_T070CliMst_Class(ccSQLITE1DBTOOL)
+            cYP_MST_CUST = New TBL_YP_MST_CUST_Class(ccDBTOOL_moto)
+            cTELMEVEX_T070CliMst = New TBL_TELMEVEX_T070CliMst_Class(ccDBTOOL_saki)
             mThread_run_msg = "ゆうプリ 出力中[4/4] 顧客"
             ' As with goods, an unknown METHOD_CUST leaves i_ret at 0 or below from the earlier
             ' steps, so no T070CliMst.csv is written.
@@ -232,8 +232,8 @@ Public Class TELMEVEX_YP_TOOL_Class
             If dt_YP_MST_USER IsNot Nothing Then
                 dt_YP_MST_USER.Dispose()
             End If
-            If cYP_TELMEVEX_MST_USER IsNot Nothing Then
-                cYP_TELMEVEX_MST_USER.close()
+            If cTELMEVEX_USER IsNot Nothing Then
+                cTELMEVEX_USER.close()
             End If
             If cYP_MST_GOODS IsNot Nothing Then
                 cYP_MST_GOODS.close()
@@ -253,11 +253,11 @@ Public Class TELMEVEX_YP_TOOL_Class
             If cTELMEVEX_T070CliMst IsNot Nothing Then
                 cTELMEVEX_T070CliMst.close()
             End If
-            If ccYPRDBTOOL IsNot Nothing Then
-                ccYPRDBTOOL.close()
+            If ccDBTOOL_moto IsNot Nothing Then
+                ccDBTOOL_moto.close()
             End If
-            If ccSQLITE1DBTOOL IsNot Nothing Then
-                ccSQLITE1DBTOOL.close()
+            If ccDBTOOL_saki IsNot Nothing Then
+                ccDBTOOL_saki.close()
             End If
         End Try
         Return (0)
@@ -751,7 +751,7 @@ Public Class TELMEVEX_YP_TOOL_Class
     Public Sub Sub_Run_Moto_Yp_MST_CUST_T070CliMst_set(ByRef cYP_MST_CUST As TBL_YP_MST_CUST_Class, _
                                               ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class)
         Dim i As Integer = 0
-        Dim i_Sw() As Integer
+        Dim i_lng() As Integer
         Dim s_mstr As String = ""
         Dim s_sp_str() As String = Nothing
         Dim s_str_dt() As String = Nothing
@@ -799,7 +799,7 @@ Public Class TELMEVEX_YP_TOOL_Class
             End If
             cTELMEVEX_T070CliMst.s_kokyaku_long_seq = s_mstr                                     '顧客長員コード
             ReDim s_sp_str(1)
-            ReDim i_Sw(1)
+            ReDim i_lng(1)
             ' The name keeps only the first two entries that Split_CrLF returns; any further ones
             ' are dropped in both branches below. Each entry is trimmed before it is measured, so
             ' the test uses the same text that is stored.
@@ -809,13 +809,13 @@ Public Class TELMEVEX_YP_TOOL_Class
                 If i < s_str_dt.Length Then
                     s_sp_str(i) = s_str_dt(i)
                 End If
-                i_Sw(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
+                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
             Next i
 
             ' When both lines are within 25, the source line breaks are kept as they are.
             ' Otherwise the two lines are joined and re-split into two pieces. The last argument,
             ' 25, must stay equal to the limit tested here.
-            If i_Sw(0) <= 25 And i_Sw(1) <= 25 Then
+            If i_lng(0) <= 25 And i_lng(1) <= 25 Then
                 cTELMEVEX_T070CliMst.s_kokyaku1_nm = s_sp_str(0).Trim                                '顧客１
                 cTELMEVEX_T070CliMst.s_kokyaku2_nm = s_sp_str(1).Trim                                '顧客２
             Else
@@ -827,18 +827,18 @@ Public Class TELMEVEX_YP_TOOL_Class
                 cTELMEVEX_T070CliMst.s_kokyaku2_nm = s_str_dt(1)                                     '顧客２
             End If
             ReDim s_sp_str(1)
-            ReDim i_Sw(1)
+            ReDim i_lng(1)
             cYP_MST_CUST.ccDbtool.Split_CrLF(cYP_MST_CUST.s_CUST_KANA_NAME, s_str_dt)
             For i = 0 To s_sp_str.Length - 1
                 s_sp_str(i) = ""
                 If i < s_str_dt.Length Then
                     s_sp_str(i) = s_str_dt(i)
                 End If
-                i_Sw(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
+                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
             Next i
             ' Kana names follow the same rule as names, but with a limit of 30. The 30 passed to
             ' the re-split must match this test.
-            If i_Sw(0) <= 30 And i_Sw(1) <= 30 Then
+            If i_lng(0) <= 30 And i_lng(1) <= 30 Then
                 cTELMEVEX_T070CliMst.s_kokyakukana1_kn = s_sp_str(0).Trim                            '"Kokyakukana1_kn"　フリガナ１
                 cTELMEVEX_T070CliMst.s_kokyakukana2_kn = s_sp_str(1).Trim                            '"Kokyakukana2_kn"　フリガナ２
             Else
@@ -868,39 +868,39 @@ Public Class TELMEVEX_YP_TOOL_Class
                 cTELMEVEX_T070CliMst.s_keisho_kbn = ""                                               '敬称区分
             End If
             ReDim s_sp_str(2)
-            ReDim i_Sw(2)
+            ReDim i_lng(2)
             cYP_MST_CUST.ccDbtool.Split_CrLF(cYP_MST_CUST.s_CUST_ADDRESS, s_str_dt)
             For i = 0 To s_sp_str.Length - 1
                 s_sp_str(i) = ""
                 If i < s_str_dt.Length Then
                     s_sp_str(i) = s_str_dt(i)
                 End If
-                i_Sw(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
+                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
             Next i
             ' The address uses up to three lines of 25. A single overlong line of 26 to 50 is
             ' split in two only when one of the other lines is empty, so the existing short line
             ' keeps its own slot. Every other overflow joins all three lines and re-splits them
             ' into three.
-            If i_Sw(0) <= 25 And i_Sw(1) <= 25 And i_Sw(2) <= 25 Then
+            If i_lng(0) <= 25 And i_lng(1) <= 25 And i_lng(2) <= 25 Then
                 cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_sp_str(0).Trim                               '"Kokyaku_adr1"　住所１
                 cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_sp_str(1).Trim                               '"Kokyaku_adr2"　住所２
                 cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_sp_str(2).Trim                               '"Kokyaku_adr3"　住所３
             Else
                 ' Here the long first line fills adr1 and adr2, and the short second line moves
                 ' down to adr3.
-                If i_Sw(0) > 25 And i_Sw(0) <= 50 And i_Sw(1) <= 25 And i_Sw(2) = 0 Then        '複数行有
+                If i_lng(0) > 25 And i_lng(0) <= 50 And i_lng(1) <= 25 And i_lng(2) = 0 Then        '複数行有
                     ReDim s_str_dt(1)
                     cYP_MST_CUST.ccDbtool.SUB_Unicode_mult_substring(s_sp_str(0).Trim, s_str_dt, 2, 16, 25)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_str_dt(0)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_str_dt(1)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_sp_str(1)
-                ElseIf i_Sw(0) > 25 And i_Sw(0) <= 50 And i_Sw(1) = 0 And i_Sw(2) <= 25 Then    '複数行有
+                ElseIf i_lng(0) > 25 And i_lng(0) <= 50 And i_lng(1) = 0 And i_lng(2) <= 25 Then    '複数行有
                     ReDim s_str_dt(1)
                     cYP_MST_CUST.ccDbtool.SUB_Unicode_mult_substring(s_sp_str(0).Trim, s_str_dt, 2, 16, 25)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_str_dt(0)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_str_dt(1)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr3 = s_sp_str(2)
-                ElseIf i_Sw(0) <= 25 And i_Sw(1) >= 25 And i_Sw(1) <= 50 And i_Sw(2) = 0 Then  '複数行有
+                ElseIf i_lng(0) <= 25 And i_lng(1) >= 25 And i_lng(1) <= 50 And i_lng(2) = 0 Then  '複数行有
                     ReDim s_str_dt(1)
                     cYP_MST_CUST.ccDbtool.SUB_Unicode_mult_substring(s_sp_str(1).Trim, s_str_dt, 2, 16, 25)
                     cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_sp_str(0)
