@@ -194,7 +194,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' Only the first setup row is read. Its fields decide whether the account may be
             ' exported.
             i_ret = cEB_gb_donyu.gb_donyu_Get(dt_EB_gb_donyu, 1)
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If
@@ -215,7 +215,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             cTELMEVEX_USER = New TBL_TELMEVEX_USER_Class(cDBTOOL_saki)
             mThread_run_msg = "E-発行business 出力中[2/7] 導入顧客"
             i_ret = cEB_gb_donyukokyaku.gb_donyukokyaku_Select(dt_EB_gb_donyukokyaku) '導入
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If
@@ -242,7 +242,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             cTELMEVEX_T070PdtMst = New TBL_TELMEVEX_T070PdtMst_Class(cDBTOOL_saki)
             mThread_run_msg = "E-発行business 出力中[3/7] 商品"
             i_ret = cEB_mbHinmei.mbHinmei_Select_Com(dt_EB_mbHinmei) '商品Master
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If
@@ -269,7 +269,7 @@ Public Class TELMEVEX_EB_TOOL_Class
 
             mThread_run_msg = "E-発行business 出力中[4/7] 荷送人"
             i_ret = cEB_mbNiokuri.mbNiokuri_Select_Com(dt_EB_mbNiokuri) '荷送人
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If
@@ -287,7 +287,7 @@ Public Class TELMEVEX_EB_TOOL_Class
                 cEB_mbOtodoke = New TBL_EB_mbOtodoke_Class(cDBTOOL_moto)
                 mThread_run_msg = "E-発行business 出力中[5/7] お届け先"
                 i_ret1 = cEB_mbOtodoke.mbOtodoke_Select_Com(dt_EB_mbOtodoke) 'お届け先
-                If i_ret1 <= -100 Then
+                If i_ret1 <= DB_NG Then
                     i_ret = -1
                     Exit Try
                 End If
@@ -318,7 +318,7 @@ Public Class TELMEVEX_EB_TOOL_Class
 
             mThread_run_msg = "E-発行business 出力中[6/7] グループ"
             i_ret = cEB_mbGroup.mbGroup_Select_Com(dt_EB_mbGroup) 'グループ
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If
@@ -344,7 +344,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             cTELMEVEX_T070AtcMst = New TBL_TELMEVEX_T070AtcMst_Class(cDBTOOL_saki)
             mThread_run_msg = "E-発行business 出力中[7/7] 記事"
             i_ret = cEB_mbKiji.mbKiji_Select_Com(dt_EB_mbKiji) '記事
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If

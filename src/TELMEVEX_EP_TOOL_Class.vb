@@ -175,7 +175,7 @@ Public Class TELMEVEX_EP_TOOL_Class
             ' A result of -100 or below is an error and ends the run with no message of its
             ' own. A result from -99 to 0 means no ledger was found and is reported as missing
             ' settings. Only a positive result continues.
-            If ret <= -100 Then
+            If ret <= DB_NG Then
                 ret = -1
                 Exit Try
             ElseIf ret <= 0 Then
@@ -192,7 +192,7 @@ Public Class TELMEVEX_EP_TOOL_Class
 
             '==========================================================================================
             ret = cEP_emddaityo.emddaityo_Get(dt_EP_emddaityo, 1)
-            If ret <= -100 Then
+            If ret <= DB_NG Then
                 ret = -1
                 Exit Try
             End If
@@ -226,7 +226,7 @@ Public Class TELMEVEX_EP_TOOL_Class
             ' Unlike the ledger step, a result from -99 to 0 is not a failure here: the
             ' customer CSV is skipped and the run goes on to products. Only -100 or below
             ' stops it.
-            If ret <= -100 Then
+            If ret <= DB_NG Then
                 ret = -1
                 Exit Try
             End If
@@ -266,7 +266,7 @@ Public Class TELMEVEX_EP_TOOL_Class
             mThread_run_msg = "E-発行Professional 出力中[3/6] 商品"
             '==========================================================================================
             ret = cEP_emkhinmei.emkhinmei_Select_Com(dt_EP_emkhinmei)
-            If ret <= -100 Then
+            If ret <= DB_NG Then
                 ret = -1
                 Exit Try
             End If
@@ -306,7 +306,7 @@ Public Class TELMEVEX_EP_TOOL_Class
             mThread_run_msg = "E-発行Professional 出力中[4/6] 荷送人"
             '==========================================================================================
             ret = cEP_emkniokuri.emkniokuri_Select_Com(dt_EP_emkniokuri)
-            If ret <= -100 Then
+            If ret <= DB_NG Then
                 ret = -1
                 Exit Try
             End If
@@ -337,7 +337,7 @@ Public Class TELMEVEX_EP_TOOL_Class
 
                 ' The recipient count is kept in ret_tods, apart from ret, so the test below
                 ' can look at both counts.
-                If ret_tods <= -100 Then
+                If ret_tods <= DB_NG Then
                     ret = -1
                     Exit Try
                 End If
@@ -386,7 +386,7 @@ Public Class TELMEVEX_EP_TOOL_Class
             mThread_run_msg = "E-発行Professional 出力中[6/6] お届けグループ"
             '==========================================================================================
             ret = cEP_emktodsakigroup.emktodsakigroup_Select_Com(dt_EP_emktodsakigroup)
-            If ret <= -100 Then
+            If ret <= DB_NG Then
                 ret = -1
                 Exit Try
             End If

@@ -146,7 +146,7 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
             cTELMEVEX_T070UsrLinMst.s_com_pc_id = s_Telmevex_com_pc_id
             cTELMEVEX_T070UsrLinMst.s_login_user_name = s_Iko_setting_login_user_name
             i_ret = cTELMEVEX_T070UsrLinMst.T070UsrLinMst_Select_iko_setting(dt_T070UsrLinMst)
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 i_ret = -1
                 Exit Try
             End If
@@ -314,7 +314,7 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
                 cTELMEVEX_T070UsrLinMst.s_com_pc_id = cTELMEVEX_USER.s_com_pc_id
                 cTELMEVEX_T070UsrLinMst.s_login_user_id = cTELMEVEX_USER.s_USER_CODE
                 i_ret = cTELMEVEX_T070UsrLinMst.T070UsrLinMst_Select_key_check(dt_T070UsrLinMst)
-                If i_ret <= -100 Then
+                If i_ret <= DB_NG Then
                     i_ret = -1
                     Exit Try
                 End If
@@ -401,7 +401,7 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
                 cTELMEVEX_T070MstMailText.s_koshin_login_group_id = cTELMEVEX_T070UsrLinMst.s_login_group_id
                 cTELMEVEX_T070MstMailText.s_kosin_login_user_id = cTELMEVEX_T070UsrLinMst.s_login_user_id
                 i_ret = cTELMEVEX_T070MstMailText.T070MstMailText_Select_key_check(dt_T070MstMailText)
-                If i_ret <= -100 Then
+                If i_ret <= DB_NG Then
                     i_ret = -1
                     Exit Try
                 End If
@@ -423,7 +423,7 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
                 cTELMEVEX_T070PodStg.s_com_pc_id = cTELMEVEX_T070UsrLinMst.s_com_pc_id
                 cTELMEVEX_T070PodStg.s_login_user_id = cTELMEVEX_T070UsrLinMst.s_login_user_id
                 i_ret = cTELMEVEX_T070PodStg.T070PodStg_Select_key(dt_T070PodStg)
-                If i_ret <= -100 Then
+                If i_ret <= DB_NG Then
                     i_ret = -1
                     Exit Try
                 End If
@@ -655,7 +655,7 @@ Public Class TELMEVEX_TELMEVEX_TOOL_Class
                 f_P_Cut_Csv(s_in_str, s_Telmevex_com_member_id, s_Telmevex_com_pc_id)
 
                 i_ret = f_P_Select_key_check(dt_key)
-                If i_ret <= -100 Then
+                If i_ret <= DB_NG Then
                     i_ret = -1
                     Exit Try
                 End If

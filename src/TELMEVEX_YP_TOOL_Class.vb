@@ -130,7 +130,7 @@ Public Class TELMEVEX_YP_TOOL_Class
             ' A select result of -100 or lower ends the run without another message here. Zero or
             ' other non-positive results mean no settings row, which this method treats as fatal
             ' because the goods and customer steps depend on the METHOD values.
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 Return (-1)
             End If
             If i_ret <= 0 Then
@@ -150,7 +150,7 @@ Public Class TELMEVEX_YP_TOOL_Class
 
             mThread_run_msg = "ゆうプリ 出力中[2/4] ユーザー"
             i_ret = cYP_MST_USER.MST_USER_Select(dt_YP_MST_USER)
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 Return (-1)
             End If
             ' With no users, or a select result between -99 and 0, no YPRUSER.csv is written and
@@ -178,7 +178,7 @@ Public Class TELMEVEX_YP_TOOL_Class
             ElseIf cYP_MST_MYCOMP.s_METHOD_GOODS = "2" Then
                 i_ret = cYP_MST_GOODS.MST_GOODS_Select_Com(dt_YP_MST_GOODS)
             End If
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 Return (-1)
             End If
             If i_ret > 0 Then
@@ -201,7 +201,7 @@ Public Class TELMEVEX_YP_TOOL_Class
             ElseIf cYP_MST_MYCOMP.s_METHOD_CUST = "2" Then
                 i_ret = cYP_MST_CUST.MST_CUST_Select_Com(dt_YP_MST_CUST)
             End If
-            If i_ret <= -100 Then
+            If i_ret <= DB_NG Then
                 Return (-1)
             End If
 
