@@ -2,8 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Data.OleDb
-Imports Byd.BaseData
-Imports Byd.DBBase
 Imports DORVETIX.DBTOOL
 Imports Byd.Connection
 
