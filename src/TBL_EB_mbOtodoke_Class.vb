@@ -86,7 +86,6 @@ Public Class TBL_EB_mbOtodoke_Class
         ' Nothing is released here, and the result is 0 in every case.
         Try
 
-            Exit Function
 
         Catch exp As Exception
 

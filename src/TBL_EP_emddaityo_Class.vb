@@ -60,7 +60,6 @@ Public Class TBL_EP_emddaityo_Class
 
         Try
 
-            Exit Function
 
         Catch exp As Exception
 

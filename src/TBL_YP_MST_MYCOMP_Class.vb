@@ -38,8 +38,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
             ' here.
             ccDbtool = c_P_cDbtool
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3040")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3040")
         End Try
 
     End Sub
@@ -58,8 +57,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
         Try
 
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3041")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3041")
         Finally
 
         End Try
@@ -82,8 +80,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
             s_METHOD_GOODS = ""
             s_METHOD_CUST = ""
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3042")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3042")
         End Try
     End Sub
 
@@ -154,8 +151,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
                 Exit Try
             End If
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3043")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3043")
             i_ret = -100
         Finally
 
@@ -183,8 +179,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
             ReDim s_Col_type((dt_P_MST_MYCOMP.Columns.Count))
             Call ccDbtool.Cut_Col_Type(dt_P_MST_MYCOMP, s_Col_type)
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3044")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3044")
         End Try
     End Sub
 
@@ -209,8 +204,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
             ' failed.
             MST_MYCOMP_Get = Cut_All_String(dt_P_MST_MYCOMP, i_P_row)
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3045")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3045")
             MST_MYCOMP_Get = -1
         Finally
 
@@ -260,8 +254,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
             'データがある時
             Cut_All_String = 0
         Catch ex As Exception
-            Dim strErr As String = ex.Message
-            MsgBox(strErr, MsgBoxStyle.OkOnly, "例外発生3046")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3046")
             Cut_All_String = -1
         Finally
 
