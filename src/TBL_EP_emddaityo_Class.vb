@@ -106,13 +106,13 @@ Public Class TBL_EP_emddaityo_Class
     Public Function emddaityo_Select(ByRef dt_P_emddaityo As DataTable) As Integer
 
         Dim i_Ret As Integer
-        Dim s_Week_Date As String
+        Dim s_ymd As String
         Dim sbSQL As StringBuilder = New StringBuilder()
 
         Dim dt_nowTime As DateTime
 
         i_Ret = 0
-        s_Week_Date = ""
+        s_ymd = ""
 
         Try
 
@@ -123,7 +123,7 @@ Public Class TBL_EP_emddaityo_Class
 
             ' Builds an eight-digit yyyymmdd value by arithmetic, which pads month and day with
             ' zeros. For example, month 3 and day 7 add 300 + 7, giving a value ending in 0307.
-            s_Week_Date = ((dt_nowTime.Year() * 10000) _
+            s_ymd = ((dt_nowTime.Year() * 10000) _
                           + (dt_nowTime.Month() * 100) _
                           + (dt_nowTime.Day())).ToString()
 
@@ -138,8 +138,8 @@ Public Class TBL_EP_emddaityo_Class
             ' Both bounds are inclusive, so a member whose period starts or ends today is
             ' included. The value is compared as a quoted string, which orders like the date only
             ' against values stored in the same eight-digit form.
-            sbSQL.Append(" [emddaityo].[comtekiyostr_ymd] <= " + DbHelper.GetSqlCharForString(s_Week_Date) + " AND")
-            sbSQL.Append(" [emddaityo].[comtekiyoend_ymd] >= " + DbHelper.GetSqlCharForString(s_Week_Date))
+            sbSQL.Append(" [emddaityo].[comtekiyostr_ymd] <= " + DbHelper.GetSqlCharForString(s_ymd) + " AND")
+            sbSQL.Append(" [emddaityo].[comtekiyoend_ymd] >= " + DbHelper.GetSqlCharForString(s_ymd))
 
             ' There is no Order by, so row positions follow whatever order the database returns.
             i_Ret = ccDbtool.SqlSelect(sbSQL.ToString(), dt_P_emddaityo)

@@ -281,7 +281,7 @@ Public Class TBL_YP_MST_USER_Class
             c_SQL_STRING.Length = 0
             c_SQL_STRING.Append("Select ")
             ' The order of these 87 columns is the contract with Cut_All_String, which reads
-            ' them by position as GetData(0) to GetData(86). A new column must be added here,
+            ' them by position as s_Col_Data(0) to s_Col_Data(86). A new column must be added here,
             ' in Cut_All_String at the matching index, and in Clear. Inserting it in the
             ' middle shifts every later field onto the wrong value.
             c_SQL_STRING.Append( _
@@ -381,19 +381,19 @@ Public Class TBL_YP_MST_USER_Class
             c_SQL_STRING.Append(" [MST_USER].[USER_CODE]")
 
             '###############
-            Dim ret As Integer = 0
+            Dim i_sqlret As Integer = 0
             ' SqlSelect fills dt_P_MST_USER, which is passed ByRef so the caller gets the
             ' table. Its result is read as follows: -100 or lower is a database failure, above
             ' 0 is the row count, and anything from -99 to 0 counts as no data.
-            ret = ccDbtool.SqlSelect(c_SQL_STRING.ToString(), dt_P_MST_USER)
+            i_sqlret = ccDbtool.SqlSelect(c_SQL_STRING.ToString(), dt_P_MST_USER)
             ' Any failure code from SqlSelect is reduced to -100, so callers cannot tell the
             ' different failure codes apart.
-            If (ret <= -100) Then '該当データ有無検索
+            If (i_sqlret <= -100) Then '該当データ有無検索
                 i_Ret = -100
             Else
                 ' Column types are stored only when rows came back. With no rows, s_Col_type
                 ' keeps whatever the previous select left in it.
-                If ret > 0 Then
+                If i_sqlret > 0 Then
                     '項目のタイプを格納
                     Call Cut_Col_type(dt_P_MST_USER)
 
@@ -402,7 +402,7 @@ Public Class TBL_YP_MST_USER_Class
                     '   該当レコード件数を戻り値にセットします。
                     ' ---------------------------------------------------------
 
-                    i_Ret = ret
+                    i_Ret = i_sqlret
                 Else
                     'データ無し
                     i_Ret = -1
@@ -485,7 +485,7 @@ Public Class TBL_YP_MST_USER_Class
     ''' </remarks>
     Private Function Cut_All_String(ByRef dt_P_MST_USER As DataTable, ByVal i_P_row As Integer) As Integer
         Dim i_Ret As Integer = 0
-        Dim GetData() As String
+        Dim s_Col_Data() As String
 
         Try
             '項目チェック
@@ -497,101 +497,101 @@ Public Class TBL_YP_MST_USER_Class
 
             ' In VB, ReDim takes an upper bound, so this gives Columns.Count + 1 slots. For
             ' the 87 selected columns, that means indexes 0 to 87.
-            ReDim GetData(dt_P_MST_USER.Columns.Count)
-            ' GetData is filled by position in the SELECT column order. The indexes below only
+            ReDim s_Col_Data(dt_P_MST_USER.Columns.Count)
+            ' s_Col_Data is filled by position in the SELECT column order. The indexes below only
             ' hold while that list is unchanged.
-            ccDbtool.Cut_All_String(dt_P_MST_USER, s_Col_type, i_P_row, GetData)
+            ccDbtool.Cut_All_String(dt_P_MST_USER, s_Col_type, i_P_row, s_Col_Data)
 
             ' If an exception is thrown partway through this block, the fields already
             ' assigned keep the new row's values and the rest keep the old ones. The method
             ' then returns -1.
-            s_USER_CODE = GetData(0)                                    '作業ユーザーコード
-            s_USER_NAME = GetData(1)                                    '作業ユーザー名
-            s_USER_KANA_NAME = GetData(2)                               '作業ユーザーカナ名
-            s_USER_POST_NO = GetData(3)                                 '郵便番号
-            s_USER_ADDRESS = GetData(4)                                 '住所
-            s_USER_TEL = GetData(5)                                     '電話番号
-            s_USER_EMAIL_ADDRESS = GetData(6)                           'Eメールアドレス
-            s_NOTICE_H_FLG = GetData(7)                                 '通知FLG
-            s_NOTICE_E_FLG = GetData(8)                                 'E－mail通知FLG
-            s_EXPORT_FILTER_DEF = GetData(9)                            '抽出時フィルタ初期値
-            s_EXPORT_POST_CHK = GetData(10)                             '備考欄にチェックが入っている場合、郵便物を抽出する
-            s_SASI_MODE = GetData(11)                                   '差出人の印刷モード
-            s_POST_EN_FLG = GetData(12)                                 '[封筒印刷仕様]追加機能F
-            s_POST_SUB = GetData(13)                                    '差出人1行目
-            s_POST_NAME = GetData(14)                                   '自分の名前を差出人として使用する
-            s_OTHER_FLG = GetData(15)                                   'その他の印刷項目
-            s_OTHER_BRC = GetData(16)                                   'その他の印刷項目入力時改行
-            s_CALC_FLG = GetData(17)                                    '計算書　計算書右下の印刷
-            s_CALC_PRT_FLG = GetData(18)                                '計算書の印刷を行わない
-            s_PAY_FLG = GetData(19)                                     'リストの前払金額の表示欄
-            s_SPECIAL_PRICE = GetData(20)                               '特定料金表挿入　手数料金額以外の額を自動挿入する
-            s_MONEY_MODE = GetData(21)                                  '現金手数料入力時の処理
-            s_AFTER_ADM_NO = GetData(22)                                '事後承諾No表記
-            s_AFTER_ADM_POST = GetData(23)                              '事後承諾労務印
-            s_AFTER_ADM_UNIT = GetData(24)                              '事後承諾取扱局
-            s_AFTER_ADM_TEXT = GetData(25)                              '事後承諾メッセージ
-            s_EXC_FLG = GetData(26)
-            s_EXC_TAX_ACCT = GetData(27)                                '実勘定科目
-            s_EXC_TAX_CALC = GetData(28)                                '計算書の科目
-            s_EXC_P_FLG = GetData(29)
-            s_EXC_RCV = GetData(30)                                     '納付の方法
-            s_EXC_ACCOUNT_NAME = GetData(31)                            '表示上の種別
-            s_EXC_ACCOUNT1 = GetData(32)                                '領収書での実勘定科目
-            s_EXC_ACCOUNT2 = GetData(33)
-            s_EXC_ACCOUNT3 = GetData(34)
-            s_EXC_PACCOUNT1 = GetData(35)
-            s_EXC_PACCOUNT2 = GetData(36)
-            s_EXC_PACCOUNT3 = GetData(37)
-            s_EXC_DTS_FLG = GetData(38)
-            s_EXC_CM_DATA = GetData(39)
-            s_EXC_ORDER_FLG = GetData(40)
-            s_EXM_FLG = GetData(41)
-            s_EXM_ID = GetData(42)
-            s_EXM_USERCODE = GetData(43)
-            s_EXM_PASSWORD = GetData(44)
-            s_EXM_KPLACE = GetData(45)
-            s_EM_SEND_TO_CMB = GetData(46)
-            s_EM_SEND_TO_ADR = GetData(47)
-            s_EM_SEND_CC_CMB = GetData(48)
-            s_EM_SEND_CC_ADR = GetData(49)
-            s_EM_SEND_BC_CMB = GetData(50)
-            s_EM_SEND_BC_ADR = GetData(51)
-            s_EM_SUBJECT_MEMO_1 = GetData(52)                           '件名メモ1
-            s_EM_SUBJECT_CBDV_1 = GetData(53)                           '件名コンボ1
-            s_EM_SUBJECT_CBDV_2 = GetData(54)                           '件名コンボ2
-            s_EM_SUBJECT_MEMO_2 = GetData(55)                           '件名メモ2
-            s_EM_LETTER_MEMO_1 = GetData(56)                            '本文メモ1
-            s_EM_LETTER_CBDV_1 = GetData(57)                            '本文コンボ1
-            s_EM_LETTER_CBDV_2 = GetData(58)                            '本文コンボ2
-            s_EM_LETTER_MEMO_2 = GetData(59)                            '本文メモ2
-            s_EM_LETTER_TXT_01 = GetData(60)                            '本文1
-            s_EM_LETTER_TXT_02 = GetData(61)                            '本文2
-            s_EM_LETTER_TXT_03 = GetData(62)                            '本文3
-            s_EM_LETTER_TXT_04 = GetData(63)                            '本文4
-            s_EM_LETTER_TXT_05 = GetData(64)                            '本文5
-            s_EM_LETTER_TXT_06 = GetData(65)                            '本文6
-            s_EM_LETTER_TXT_07 = GetData(66)                            '本文7
-            s_EM_LETTER_TXT_08 = GetData(67)                            '本文8
-            s_EM_LETTER_TXT_09 = GetData(68)                            '本文9
-            s_EM_LETTER_TXT_10 = GetData(69)                            '本文10
-            s_EM_LETTER_CMB_01 = GetData(70)                            '中身1にかかるコンボボックス
-            s_EM_LETTER_CMB_02 = GetData(71)                            '中身2にかかるコンボボックス
-            s_EM_LETTER_CMB_03 = GetData(72)                            '中身3にかかるコンボボックス
-            s_EM_LETTER_CMB_04 = GetData(73)                            '中身4にかかるコンボボックス
-            s_EM_LETTER_CMB_05 = GetData(74)                            '中身5にかかるコンボボックス
-            s_EM_LETTER_CMB_06 = GetData(75)                            '中身6にかかるコンボボックス
-            s_EM_LETTER_CMB_07 = GetData(76)                            '中身7にかかるコンボボックス
-            s_EM_LETTER_CMB_08 = GetData(77)                            '中身8にかかるコンボボックス
-            s_EM_LETTER_CMB_09 = GetData(78)                            '中身9にかかるコンボボックス
-            s_EM_LETTER_CMB_10 = GetData(79)                            '中身10にかかるコンボボックス
-            s_EM_LETTER_MEMO_3 = GetData(80)                            '本文メモ
-            s_DATE_INSERT = GetData(81)                                 '登録日時
-            s_DATE_UPDATE = GetData(82)                                 '最終更新日時
-            s_KB_DV_TIME = GetData(83)
-            s_SPECIAL_MAIL = GetData(84)
-            s_FARE_YOUPACK_FLG = GetData(85)                            'YOUパック運賃表示
-            s_FARE_YOUMAIL_FLG = GetData(86)                            'YOUメール運賃表示
+            s_USER_CODE = s_Col_Data(0)                                 '作業ユーザーコード
+            s_USER_NAME = s_Col_Data(1)                                 '作業ユーザー名
+            s_USER_KANA_NAME = s_Col_Data(2)                            '作業ユーザーカナ名
+            s_USER_POST_NO = s_Col_Data(3)                              '郵便番号
+            s_USER_ADDRESS = s_Col_Data(4)                              '住所
+            s_USER_TEL = s_Col_Data(5)                                  '電話番号
+            s_USER_EMAIL_ADDRESS = s_Col_Data(6)                        'Eメールアドレス
+            s_NOTICE_H_FLG = s_Col_Data(7)                              '通知FLG
+            s_NOTICE_E_FLG = s_Col_Data(8)                              'E－mail通知FLG
+            s_EXPORT_FILTER_DEF = s_Col_Data(9)                         '抽出時フィルタ初期値
+            s_EXPORT_POST_CHK = s_Col_Data(10)                          '備考欄にチェックが入っている場合、郵便物を抽出する
+            s_SASI_MODE = s_Col_Data(11)                                '差出人の印刷モード
+            s_POST_EN_FLG = s_Col_Data(12)                              '[封筒印刷仕様]追加機能F
+            s_POST_SUB = s_Col_Data(13)                                 '差出人1行目
+            s_POST_NAME = s_Col_Data(14)                                '自分の名前を差出人として使用する
+            s_OTHER_FLG = s_Col_Data(15)                                'その他の印刷項目
+            s_OTHER_BRC = s_Col_Data(16)                                'その他の印刷項目入力時改行
+            s_CALC_FLG = s_Col_Data(17)                                 '計算書　計算書右下の印刷
+            s_CALC_PRT_FLG = s_Col_Data(18)                             '計算書の印刷を行わない
+            s_PAY_FLG = s_Col_Data(19)                                  'リストの前払金額の表示欄
+            s_SPECIAL_PRICE = s_Col_Data(20)                            '特定料金表挿入　手数料金額以外の額を自動挿入する
+            s_MONEY_MODE = s_Col_Data(21)                               '現金手数料入力時の処理
+            s_AFTER_ADM_NO = s_Col_Data(22)                             '事後承諾No表記
+            s_AFTER_ADM_POST = s_Col_Data(23)                           '事後承諾労務印
+            s_AFTER_ADM_UNIT = s_Col_Data(24)                           '事後承諾取扱局
+            s_AFTER_ADM_TEXT = s_Col_Data(25)                           '事後承諾メッセージ
+            s_EXC_FLG = s_Col_Data(26)
+            s_EXC_TAX_ACCT = s_Col_Data(27)                             '実勘定科目
+            s_EXC_TAX_CALC = s_Col_Data(28)                             '計算書の科目
+            s_EXC_P_FLG = s_Col_Data(29)
+            s_EXC_RCV = s_Col_Data(30)                                  '納付の方法
+            s_EXC_ACCOUNT_NAME = s_Col_Data(31)                         '表示上の種別
+            s_EXC_ACCOUNT1 = s_Col_Data(32)                             '領収書での実勘定科目
+            s_EXC_ACCOUNT2 = s_Col_Data(33)
+            s_EXC_ACCOUNT3 = s_Col_Data(34)
+            s_EXC_PACCOUNT1 = s_Col_Data(35)
+            s_EXC_PACCOUNT2 = s_Col_Data(36)
+            s_EXC_PACCOUNT3 = s_Col_Data(37)
+            s_EXC_DTS_FLG = s_Col_Data(38)
+            s_EXC_CM_DATA = s_Col_Data(39)
+            s_EXC_ORDER_FLG = s_Col_Data(40)
+            s_EXM_FLG = s_Col_Data(41)
+            s_EXM_ID = s_Col_Data(42)
+            s_EXM_USERCODE = s_Col_Data(43)
+            s_EXM_PASSWORD = s_Col_Data(44)
+            s_EXM_KPLACE = s_Col_Data(45)
+            s_EM_SEND_TO_CMB = s_Col_Data(46)
+            s_EM_SEND_TO_ADR = s_Col_Data(47)
+            s_EM_SEND_CC_CMB = s_Col_Data(48)
+            s_EM_SEND_CC_ADR = s_Col_Data(49)
+            s_EM_SEND_BC_CMB = s_Col_Data(50)
+            s_EM_SEND_BC_ADR = s_Col_Data(51)
+            s_EM_SUBJECT_MEMO_1 = s_Col_Data(52)                        '件名メモ1
+            s_EM_SUBJECT_CBDV_1 = s_Col_Data(53)                        '件名コンボ1
+            s_EM_SUBJECT_CBDV_2 = s_Col_Data(54)                        '件名コンボ2
+            s_EM_SUBJECT_MEMO_2 = s_Col_Data(55)                        '件名メモ2
+            s_EM_LETTER_MEMO_1 = s_Col_Data(56)                         '本文メモ1
+            s_EM_LETTER_CBDV_1 = s_Col_Data(57)                         '本文コンボ1
+            s_EM_LETTER_CBDV_2 = s_Col_Data(58)                         '本文コンボ2
+            s_EM_LETTER_MEMO_2 = s_Col_Data(59)                         '本文メモ2
+            s_EM_LETTER_TXT_01 = s_Col_Data(60)                         '本文1
+            s_EM_LETTER_TXT_02 = s_Col_Data(61)                         '本文2
+            s_EM_LETTER_TXT_03 = s_Col_Data(62)                         '本文3
+            s_EM_LETTER_TXT_04 = s_Col_Data(63)                         '本文4
+            s_EM_LETTER_TXT_05 = s_Col_Data(64)                         '本文5
+            s_EM_LETTER_TXT_06 = s_Col_Data(65)                         '本文6
+            s_EM_LETTER_TXT_07 = s_Col_Data(66)                         '本文7
+            s_EM_LETTER_TXT_08 = s_Col_Data(67)                         '本文8
+            s_EM_LETTER_TXT_09 = s_Col_Data(68)                         '本文9
+            s_EM_LETTER_TXT_10 = s_Col_Data(69)                         '本文10
+            s_EM_LETTER_CMB_01 = s_Col_Data(70)                         '中身1にかかるコンボボックス
+            s_EM_LETTER_CMB_02 = s_Col_Data(71)                         '中身2にかかるコンボボックス
+            s_EM_LETTER_CMB_03 = s_Col_Data(72)                         '中身3にかかるコンボボックス
+            s_EM_LETTER_CMB_04 = s_Col_Data(73)                         '中身4にかかるコンボボックス
+            s_EM_LETTER_CMB_05 = s_Col_Data(74)                         '中身5にかかるコンボボックス
+            s_EM_LETTER_CMB_06 = s_Col_Data(75)                         '中身6にかかるコンボボックス
+            s_EM_LETTER_CMB_07 = s_Col_Data(76)                         '中身7にかかるコンボボックス
+            s_EM_LETTER_CMB_08 = s_Col_Data(77)                         '中身8にかかるコンボボックス
+            s_EM_LETTER_CMB_09 = s_Col_Data(78)                         '中身9にかかるコンボボックス
+            s_EM_LETTER_CMB_10 = s_Col_Data(79)                         '中身10にかかるコンボボックス
+            s_EM_LETTER_MEMO_3 = s_Col_Data(80)                         '本文メモ
+            s_DATE_INSERT = s_Col_Data(81)                              '登録日時
+            s_DATE_UPDATE = s_Col_Data(82)                              '最終更新日時
+            s_KB_DV_TIME = s_Col_Data(83)
+            s_SPECIAL_MAIL = s_Col_Data(84)
+            s_FARE_YOUPACK_FLG = s_Col_Data(85)                         'YOUパック運賃表示
+            s_FARE_YOUMAIL_FLG = s_Col_Data(86)                         'YOUメール運賃表示
 
             '###############
 
