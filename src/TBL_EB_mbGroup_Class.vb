@@ -166,9 +166,9 @@ Public Class TBL_EB_mbGroup_Class
 
             i_sqlret = ccDbtool.SqlSelect(sSql.ToString, dt_P_mbGroup)
             ' SqlSelect results of -100 or below are DB errors; 0 and -1 to -99 both become -1.
-            If i_sqlret <= -100 Then
+            If i_sqlret <= DB_NG Then
                 'DBエラー
-                i_ret = -100
+                i_ret = DB_NG
             ElseIf i_sqlret > 0 Then
                 'データ取得
                 '列タイプ分解
@@ -185,7 +185,7 @@ Public Class TBL_EB_mbGroup_Class
             ' Exceptions are shown to the user and reported as -100, the same as a DB error.
             MsgBox(ex.Message, , "例外発生1043")
             '例外エラー
-            i_ret = -100
+            i_ret = DB_NG
         Finally
 
         End Try

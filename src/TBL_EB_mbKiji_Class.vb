@@ -131,9 +131,9 @@ Public Class TBL_EB_mbKiji_Class
 
             i_sqlret = ccDbtool.SqlSelect(sSql.ToString, dt_P_mbKiji)
             ' SqlSelect results of -100 or below are DB errors; 0 and -1 to -99 both become -1.
-            If i_sqlret <= -100 Then
+            If i_sqlret <= DB_NG Then
                 'DBエラー
-                i_ret = -100
+                i_ret = DB_NG
             ElseIf i_sqlret > 0 Then
                 'データ取得
                 '列タイプ分解
@@ -150,7 +150,7 @@ Public Class TBL_EB_mbKiji_Class
             ' Exceptions are shown to the user and reported as -100, the same as a DB error.
             MsgBox(ex.Message, , "例外発生1083")
             '例外エラー
-            i_ret = -100
+            i_ret = DB_NG
         Finally
 
         End Try

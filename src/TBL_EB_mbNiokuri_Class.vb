@@ -256,8 +256,8 @@ Public Class TBL_EB_mbNiokuri_Class
 
             ' A result from SqlSelect of -100 or lower is a failure and a result above 0 is a row
             ' count. A result of 0 or from -1 to -99 falls through to -1 below.
-            If i_Ret <= -100 Then         '処理失敗の場合
-                mbNiokuri_Select_Com = -100
+            If i_Ret <= DB_NG Then        '処理失敗の場合
+                mbNiokuri_Select_Com = DB_NG
                 Exit Function
             ElseIf i_Ret > 0 Then         '处理成功,检索到结果
 
@@ -277,7 +277,7 @@ Public Class TBL_EB_mbNiokuri_Class
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生1103")
             ' The message box has already been shown, and the caller gets the same -100 as for a
             ' database failure.
-            mbNiokuri_Select_Com = -100
+            mbNiokuri_Select_Com = DB_NG
 
         Finally
 

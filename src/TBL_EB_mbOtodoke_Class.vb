@@ -207,8 +207,8 @@ Public Class TBL_EB_mbOtodoke_Class
 
 
             ' -100 or lower means failure and above 0 is a row count. Anything else becomes -1.
-            If i_Ret <= -100 Then         '処理失敗の場合
-                mbOtodoke_Select_Com = -100
+            If i_Ret <= DB_NG Then        '処理失敗の場合
+                mbOtodoke_Select_Com = DB_NG
                 Exit Function
             ElseIf i_Ret > 0 Then         '处理成功,检索到结果
 
@@ -226,7 +226,7 @@ Public Class TBL_EB_mbOtodoke_Class
         Catch exp As Exception
 
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生1123")
-            mbOtodoke_Select_Com = -100
+            mbOtodoke_Select_Com = DB_NG
 
         Finally
 

@@ -145,8 +145,8 @@ Public Class TBL_EP_emddaityo_Class
             i_Ret = ccDbtool.SqlSelect(sbSQL.ToString(), dt_P_emddaityo)
 
             ' -100 or lower is failure and above 0 is a row count. Anything else becomes -1.
-            If i_Ret <= -100 Then         '処理失敗の場合
-                emddaityo_Select = -100
+            If i_Ret <= DB_NG Then        '処理失敗の場合
+                emddaityo_Select = DB_NG
                 Exit Function
             ElseIf i_Ret > 0 Then         '处理成功,检索到结果
 
@@ -162,7 +162,7 @@ Public Class TBL_EP_emddaityo_Class
         Catch exp As Exception
 
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生2003")
-            emddaityo_Select = -100
+            emddaityo_Select = DB_NG
 
         End Try
 
@@ -219,7 +219,7 @@ Public Class TBL_EP_emddaityo_Class
         Catch exp As Exception
 
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生2005")
-            emddaityo_Get = -100
+            emddaityo_Get = DB_NG
 
         End Try
 

@@ -193,8 +193,8 @@ Public Class TBL_EP_emddaityo_kk_Class
             sSql.Append(" [emddaityo_kk].[combmn_cd]")                  '部門コード
 
             i_cnt = ccDbtool.SqlSelect(sSql.ToString, dt_P_emddaityo_kk)
-            If (i_cnt <= -100) Then
-                i_ret = -100
+            If (i_cnt <= DB_NG) Then
+                i_ret = DB_NG
                 GoTo end_proc
             Else
                 If (i_cnt > 0) Then
@@ -209,7 +209,7 @@ Public Class TBL_EP_emddaityo_kk_Class
             i_ret = -1
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生2024")
-            i_ret = -100
+            i_ret = DB_NG
         Finally
 
         End Try

@@ -175,8 +175,8 @@ Public Class TBL_EP_emkhinmei_Class
             sSql.Append(" [BMN_KBN]")                                   ' 部門共通と個別の順
 
             i_cnt = ccDbtool.SqlSelect(sSql.ToString, dt_P_emkhinmei)
-            If (i_cnt <= -100) Then
-                i_ret = -100
+            If (i_cnt <= DB_NG) Then
+                i_ret = DB_NG
                 GoTo end_proc
             Else
                 If (i_cnt > 0) Then
@@ -188,7 +188,7 @@ Public Class TBL_EP_emkhinmei_Class
             i_ret = -1
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生2043")
-            i_ret = -100
+            i_ret = DB_NG
         Finally
 
         End Try

@@ -137,8 +137,8 @@ Public Class TBL_EP_emkkiji_Class
             sSql.Append(" [emkkiji].[kiji_cd] ")                        '記事コード
 
             i_cnt = ccDbtool.SqlSelect(sSql.ToString, dt_P_emkkiji)
-            If (i_cnt <= -100) Then
-                i_ret = -100
+            If (i_cnt <= DB_NG) Then
+                i_ret = DB_NG
                 GoTo end_proc
             Else
                 If (i_cnt > 0) Then
@@ -152,7 +152,7 @@ Public Class TBL_EP_emkkiji_Class
             i_ret = -1
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生2063")
-            i_ret = -100
+            i_ret = DB_NG
         Finally
 
         End Try

@@ -157,8 +157,8 @@ Public Class TBL_EP_emkniokuri_Class
 
             i_ret = ccDbtool.SqlSelect(sb_Select.ToString, dt_P_emkniokuri)
 
-            If i_ret <= -100 Then
-                emkniokuri_Select_Com = -100
+            If i_ret <= DB_NG Then
+                emkniokuri_Select_Com = DB_NG
                 GoTo Proc_End
             ElseIf i_ret > 0 Then
                 Call Cut_Col_type(dt_P_emkniokuri)
@@ -172,7 +172,7 @@ Public Class TBL_EP_emkniokuri_Class
         Catch ex As Exception
 
             MsgBox(ex.Message, , "例外発生2083")
-            emkniokuri_Select_Com = -100
+            emkniokuri_Select_Com = DB_NG
 
         Finally
 

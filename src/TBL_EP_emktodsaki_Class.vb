@@ -175,8 +175,8 @@ Public Class TBL_EP_emktodsaki_Class
 
             i_ret = ccDbtool.SqlSelect(sb_Select.ToString, dt_P_emktodsaki)
 
-            If i_ret <= -100 Then
-                emktodsaki_Select_Com = -100
+            If i_ret <= DB_NG Then
+                emktodsaki_Select_Com = DB_NG
                 GoTo Proc_End
             ElseIf i_ret > 0 Then
                 Call Cut_Col_type(dt_P_emktodsaki)
@@ -190,7 +190,7 @@ Public Class TBL_EP_emktodsaki_Class
         Catch ex As Exception
 
             MsgBox(ex.Message, , "例外発生2103")
-            emktodsaki_Select_Com = -100
+            emktodsaki_Select_Com = DB_NG
 
         Finally
 

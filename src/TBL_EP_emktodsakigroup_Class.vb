@@ -130,8 +130,8 @@ Public Class TBL_EP_emktodsakigroup_Class
 
             i_ret = ccDbtool.SqlSelect(sb_Select.ToString, dt_P_emktodsakigroup)
 
-            If i_ret <= -100 Then
-                emktodsakigroup_Select_Com = -100
+            If i_ret <= DB_NG Then
+                emktodsakigroup_Select_Com = DB_NG
                 GoTo Proc_End
             ElseIf i_ret > 0 Then
                 Call Cut_Col_type(dt_P_emktodsakigroup)
@@ -145,7 +145,7 @@ Public Class TBL_EP_emktodsakigroup_Class
         Catch ex As Exception
 
             MsgBox(ex.Message, , "例外発生2123")
-            emktodsakigroup_Select_Com = -100
+            emktodsakigroup_Select_Com = DB_NG
 
         Finally
 

@@ -170,8 +170,8 @@ Public Class TBL_YP_MST_CUST_Class
             iret = ccDbtool.SqlSelect(sb_P_Sql.ToString, dt_P_MST_CUST)   'SQL文発行からテーブルの取得
             ' Results of -100 or lower mean failure. Any value from -99 to 0 is reported as -1,
             ' the same as no data.
-            If iret <= -100 Then                        'SQL発行に失敗した場合
-                Ret = -100                               '終了コード(異常)
+            If iret <= DB_NG Then                       'SQL発行に失敗した場合
+                Ret = DB_NG                              '終了コード(異常)
             ElseIf iret > 0 Then                       'テーブルデータが有る場合
                 ' Column types are refreshed only when rows come back. A Get after a zero-row
                 ' select uses whatever types an earlier select left behind, or none at all.
@@ -184,7 +184,7 @@ Public Class TBL_YP_MST_CUST_Class
             ' Exceptions never reach the caller. Each method shows its own caption number and
             ' returns -100.
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3003")
-            Ret = -100                                   '終了コード(異常)
+            Ret = DB_NG                                  '終了コード(異常)
         Finally
         End Try
         Return (Ret)
@@ -241,8 +241,8 @@ Public Class TBL_YP_MST_CUST_Class
             sb_P_Sql.Append(" [MST_CUST].[CUST_LONG_CODE] ")
 
             iret = ccDbtool.SqlSelect(sb_P_Sql.ToString, dt_P_MST_CUST)   'SQL文発行からテーブルの取得
-            If iret <= -100 Then                        'SQL発行に失敗した場合
-                Ret = -100                               '終了コード(異常)
+            If iret <= DB_NG Then                       'SQL発行に失敗した場合
+                Ret = DB_NG                              '終了コード(異常)
             ElseIf iret > 0 Then                       'テーブルデータが有る場合
                 ' Same return-code mapping as MST_CUST_Select.
                 Call Cut_Col_type(dt_P_MST_CUST)
@@ -252,7 +252,7 @@ Public Class TBL_YP_MST_CUST_Class
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3004")
-            Ret = -100                                   '終了コード(異常)
+            Ret = DB_NG                                  '終了コード(異常)
         Finally
         End Try
         Return (Ret)

@@ -183,8 +183,8 @@ Public Class TBL_YP_MST_GOODS_Class
             iret = ccDbtool.SqlSelect(sb_P_Sql.ToString, dt_P_MST_GOODS)   'SQL文発行からテーブルの取得
             ' Results of -100 or lower mean failure. Any value from -99 to 0 is reported as -1,
             ' the same as no data.
-            If iret <= -100 Then                        'SQL発行に失敗した場合
-                Ret = -100                               '終了コード(異常)
+            If iret <= DB_NG Then                       'SQL発行に失敗した場合
+                Ret = DB_NG                              '終了コード(異常)
             ElseIf iret > 0 Then                       'テーブルデータが有る場合
                 ' Column types are refreshed only when rows come back. A Get after a zero-row
                 ' select uses whatever types an earlier select left behind, or none at all.
@@ -197,7 +197,7 @@ Public Class TBL_YP_MST_GOODS_Class
             ' Exceptions never reach the caller. Each method shows its own caption number and
             ' returns -100.
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3023")
-            Ret = -100                                   '終了コード(異常)
+            Ret = DB_NG                                  '終了コード(異常)
         Finally
         End Try
         Return (Ret)
@@ -256,8 +256,8 @@ Public Class TBL_YP_MST_GOODS_Class
             sb_P_Sql.Append(" [MST_GOODS].[GOODS_CODE] ")
 
             iret = ccDbtool.SqlSelect(sb_P_Sql.ToString, dt_P_MST_GOODS)   'SQL文発行からテーブルの取得
-            If iret <= -100 Then                        'SQL発行に失敗した場合
-                Ret = -100                               '終了コード(異常)
+            If iret <= DB_NG Then                       'SQL発行に失敗した場合
+                Ret = DB_NG                              '終了コード(異常)
             ElseIf iret > 0 Then                       'テーブルデータが有る場合
                 ' Same return-code mapping as MST_GOODS_Select.
                 Call Cut_Col_type(dt_P_MST_GOODS)
@@ -267,7 +267,7 @@ Public Class TBL_YP_MST_GOODS_Class
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3024")
-            Ret = -100                                   '終了コード(異常)
+            Ret = DB_NG                                  '終了コード(異常)
         Finally
         End Try
         Return (Ret)

@@ -133,10 +133,10 @@ Public Class TBL_YP_MST_MYCOMP_Class
             '-----------------
             MST_MYCOMP_Select = ccDbtool.SqlSelect(sbSQL.ToString, dt_P_MST_MYCOMP)
             'Sqlの実行結果
-            If MST_MYCOMP_Select <= -100 Then
+            If MST_MYCOMP_Select <= DB_NG Then
                 ' Any result of -100 or lower becomes exactly -100. Results from -99 to 0 all fall
                 ' to the no-data branch and give -1.
-                i_ret = -100
+                i_ret = DB_NG
                 Exit Try
             ElseIf MST_MYCOMP_Select > 0 Then
                 '正常処理
@@ -152,7 +152,7 @@ Public Class TBL_YP_MST_MYCOMP_Class
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生3043")
-            i_ret = -100
+            i_ret = DB_NG
         Finally
 
         End Try

@@ -388,8 +388,8 @@ Public Class TBL_YP_MST_USER_Class
             i_sqlret = ccDbtool.SqlSelect(c_SQL_STRING.ToString(), dt_P_MST_USER)
             ' Any failure code from SqlSelect is reduced to -100, so callers cannot tell the
             ' different failure codes apart.
-            If (i_sqlret <= -100) Then '該当データ有無検索
-                i_Ret = -100
+            If (i_sqlret <= DB_NG) Then '該当データ有無検索
+                i_Ret = DB_NG
             Else
                 ' Column types are stored only when rows came back. With no rows, s_Col_type
                 ' keeps whatever the previous select left in it.
@@ -415,7 +415,7 @@ Public Class TBL_YP_MST_USER_Class
             ' An exception is reported as -100, the same as a database failure. Callers
             ' therefore see three results: -100 for a failure, -1 for no rows, and a positive
             ' row count.
-            i_Ret = -100
+            i_Ret = DB_NG
         Finally
 
         End Try
