@@ -207,7 +207,7 @@ Public Class TBL_EP_emddaityo_Class
     '------------------------------------------------------------------------------------
     Public Function emddaityo_Get(ByRef dt_P_emddaityo As DataTable, _
                         ByVal i_P_row As Integer) As Integer
-        ' Unlike the other two classes, an exception reaching this handler gives -100.
+        ' Unlike the other table classes' Get, an exception reaching this handler gives -100.
         ' Cut_All_String handles its own exceptions and returns -1.
         emddaityo_Get = 0
 
