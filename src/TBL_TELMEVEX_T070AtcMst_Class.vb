@@ -1,6 +1,5 @@
 Imports DORVETIX.DBTOOL
 Imports System.Text
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
 ''' One instance holds one row of T070AtcMst in its public fields. The SQL methods read those

@@ -1,4 +1,3 @@
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
 ''' <summary>
 ''' Holds one T070CliMst row as strings, one public field per column. Every method catches its own
 ''' exceptions and shows a message box instead of rethrowing, so callers learn of failure only

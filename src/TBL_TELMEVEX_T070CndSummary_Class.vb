@@ -2,7 +2,6 @@ Option Explicit On
 
 Imports System.Text
 Imports DORVETIX.DBTOOL
-Imports jp.pelrora.LabelPrintClient.Z01I01V01
 
 ''' <summary>
 ''' Data access for T070CndSummary. Set the four match fields before calling; delete, copy and check

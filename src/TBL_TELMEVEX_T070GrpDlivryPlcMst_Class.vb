@@ -2,7 +2,6 @@ Option Explicit On
 
 Imports System.Text
 Imports DORVETIX.DBTOOL
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
 ''' Holds one T070GrpDlivryPlcMst row as public string fields. Callers set the fields and then call

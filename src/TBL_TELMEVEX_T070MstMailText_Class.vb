@@ -1,5 +1,3 @@
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
-
 ''' <summary>
 ''' Holds one mail-template record as public string fields and runs the table's SQL through the
 ''' DBTOOL passed to the constructor. Callers fill the fields and then call one of the

@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports DORVETIX.DBTOOL
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
 ''' Each call runs one statement through the cDBTOOL handed to the constructor, using key fields set

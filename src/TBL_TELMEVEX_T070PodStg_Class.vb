@@ -1,5 +1,3 @@
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
-
 ''' <summary>
 ''' One row of T070PodStg per com_member_id, com_pc_id and login_user_id, held in public string
 ''' fields. Delete, Update, both Selects and the copy match rows on those three fields;

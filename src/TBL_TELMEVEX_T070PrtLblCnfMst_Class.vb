@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports DORVETIX.DBTOOL
 Imports System.Text
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
 ''' Data access for T070PrtLblCnfMst, keyed on member, PC, login group and login user. Each

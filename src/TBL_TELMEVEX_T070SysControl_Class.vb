@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports DORVETIX.DBTOOL
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
 ''' Data access for the T070SysControl table, one set of rows per user. Callers set the four key

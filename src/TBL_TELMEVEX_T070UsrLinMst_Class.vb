@@ -1,5 +1,4 @@
 Imports DORVETIX.DBTOOL
-Imports jp.jp_post.LabelPrintClient.Z01I01V01.Utility
 Imports System.Text
 ''' <summary>
 ''' Reads and writes T070UsrLinMst through ccDbtool, keyed by com_member_id, com_pc_id and

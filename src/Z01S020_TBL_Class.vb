@@ -1,4 +1,3 @@
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 Imports System.Text
 ''' <summary>
 ''' Reads member entries valid today for login users that are not deleted, and holds one row's
