@@ -97,8 +97,6 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
 
         Dim i_rtn As Integer = Nothing
         Dim sb_sqlstr As StringBuilder = New StringBuilder
-        Dim i_sql_rtn As Integer
-        Dim i_idx As Integer = 0
 
         Try
             i_rtn = -1
@@ -168,8 +166,6 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
     Public Function T070AtcMst_Update() As Integer
         Dim i_rtn As Integer = Nothing
         Dim sb_sqlstr As StringBuilder = New StringBuilder
-        Dim i_sql_rtn As Integer
-        Dim i_idx As Integer = 0
 
         Try
             i_rtn = -1
@@ -257,7 +253,6 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
         Dim i_rtn As Integer = Nothing
         Dim sb_sqlstr As StringBuilder = New StringBuilder
         Dim i_sql_rtn As Integer
-        Dim i_idx As Integer = 0
 
         Try
             i_rtn = -1

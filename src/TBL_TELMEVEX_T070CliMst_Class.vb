@@ -215,7 +215,6 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
 
         Dim s_SQL As New System.Text.StringBuilder
         Dim l_ret As Integer = 0
-        Dim Counter As Integer = 0
 
         '***** DB Access *****
         Try
@@ -397,7 +396,6 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
 
         Dim s_SQL As New System.Text.StringBuilder
         Dim l_ret As Integer = 0
-        Dim Counter As Integer = 0
 
         '***** DB Access *****
         Try

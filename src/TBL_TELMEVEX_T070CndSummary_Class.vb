@@ -88,7 +88,6 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
 
         Dim i_num As Integer = 0
         Dim sb_sql As New StringBuilder
-        Dim i_cnt As Integer = 0
 
         Try
             i_num = -1
@@ -154,7 +153,6 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
 
         Dim i_num As Integer = 0
         Dim sb_sql As New StringBuilder
-        Dim i_cnt As Integer = 0
 
         Try
             i_num = -1

@@ -54,7 +54,6 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
     Public Function T070MstPrintrStg_Delete() As Integer
         Dim iReturn As Integer = 0
         Dim sbSql As New System.Text.StringBuilder
-        Dim iRowCount As Integer = 0
 
         Try
             iReturn = -1
@@ -103,7 +102,6 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
     Public Function T070MstPrintrStg_Insert_copy() As Integer
         Dim iReturn As Integer = 0
         Dim sbSql As New System.Text.StringBuilder
-        Dim iRowCount As Integer = 0
 
         Try
             iReturn = -1

@@ -160,9 +160,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 	Public Function T070PodStg_Delete() As Integer
 		Dim ret As Integer
 		Dim sql As New Text.StringBuilder
-		Dim record_cnt As Integer
 
-		record_cnt = 0
 		Try
 			ret = -1
 			sql.Length = 0
@@ -205,9 +203,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 	Public Function T070PodStg_Insert_copy() As Integer
 		Dim ret As Integer
 		Dim sql As New Text.StringBuilder
-		Dim record_cnt As Integer
 
-		record_cnt = 0
 		Try
 			ret = -1
 
@@ -363,9 +359,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 	Public Function T070PodStg_Insert() As Integer
 		Dim ret As Integer
 		Dim sql As New Text.StringBuilder
-		Dim record_cnt As Integer
 
-		record_cnt = 0
 		Try
 			ret = -1
 			Call Cut_Type_Conv()
@@ -514,9 +508,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 	Public Function T070PodStg_Update() As Integer
 		Dim ret As Integer
 		Dim sql As New Text.StringBuilder
-		Dim record_cnt As Integer
 
-		record_cnt = 0
 		Try
 			ret = -1
 			Call Cut_Type_Conv()

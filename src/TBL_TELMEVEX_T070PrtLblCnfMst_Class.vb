@@ -91,7 +91,6 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
         ' Delete removes every row that matches all four key fields; the s_New_ fields are not
         ' used.
         Dim s_sql As New StringBuilder
-        Dim i_no As Integer = 0
 
         Try
             '初期化
@@ -147,7 +146,6 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
         ' Insert_copy duplicates the source user's rows under s_New_login_group_id and
         ' s_New_login_user_id within one Insert ... Select statement.
         Dim s_sql As New StringBuilder
-        Dim i_no As Integer = 0
 
         Try
             '初期化
@@ -411,7 +409,6 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
         ' Delete removes every layout row matching the four key fields; the s_New_ fields are
         ' not used.
         Dim s_sql As New StringBuilder
-        Dim i_no As Integer = 0
 
         Try
             '初期化
@@ -463,7 +460,6 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
     '****************************************************************************************
     Public Function T070SepDefLdgShtMstBDw_Insert_copy() As Integer
         Dim s_sql As New StringBuilder
-        Dim i_no As Integer = 0
 
         Try
             '初期化

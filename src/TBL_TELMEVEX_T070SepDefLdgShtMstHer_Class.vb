@@ -55,7 +55,6 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
     Public Function T070SepDefLdgShtMstHer_Delete() As Integer
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
-        Dim i_Cnt As Integer = 0
         Try
             int_Result = -1
             sql.Length = 0
@@ -91,7 +90,6 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
     Public Function T070SepDefLdgShtMstHer_Insert_copy() As Integer
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
-        Dim i_Cnt As Integer = 0
         Try
             int_Result = -1
             sql.Length = 0
@@ -151,7 +149,6 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
     Public Function T070SepDefLdgShtMstHer_Select_key_check(ByRef dt_P_T070SepDefLdgShtMstHer As DataTable) As Integer
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
-        Dim i_Cnt As Integer = 0
         Try
             int_Result = -1
             sql.Length = 0

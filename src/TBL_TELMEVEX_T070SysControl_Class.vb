@@ -55,7 +55,6 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
     Public Function T070SysControl_Delete() As Integer
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
-        Dim i_Cnt As Integer = 0
         Try
             int_Result = -1
             sql.Length = 0
@@ -91,7 +90,6 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
     Public Function T070SysControl_Insert_copy() As Integer
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
-        Dim i_Cnt As Integer = 0
         Try
             int_Result = -1
             sql.Length = 0
@@ -161,7 +159,6 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
     Public Function T070SysControl_Select_key_check(ByRef dt_P_T070SysControl As DataTable) As Integer
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
-        Dim i_Cnt As Integer = 0
         Try
             int_Result = -1
             sql.Length = 0

@@ -206,11 +206,9 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
 
     Public Function T070UsrLinMst_Delete() As Integer
 
-        Dim i_ret As Integer
         '変数の初期化
         Dim i_db_ret As Integer = 0
         Dim sb_sql As New StringBuilder
-        i_ret = 0
 
         Try
             i_db_ret = -1
@@ -270,11 +268,9 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
     '------------------------------------------------------
     Public Function T070UsrLinMst_Insert_copy() As Integer
 
-        Dim i_ret As Integer
         '変数の初期化
         Dim i_db_ret As Integer = 0
         Dim sb_sql As New StringBuilder
-        i_ret = 0
 
         Try
             i_db_ret = -1
@@ -419,11 +415,9 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
     '------------------------------------------------------
     Public Function T070UsrLinMst_Insert() As Integer
 
-        Dim i_ret As Integer
         '変数の初期化
         Dim i_db_ret As Integer = 0
         Dim sb_sql As New StringBuilder
-        i_ret = 0
 
         Try
             ' Cut_Type_Conv must run before the SQL is built. It rewrites s_toroku_ymd and
@@ -616,11 +610,9 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
     '------------------------------------------------------
     Public Function T070UsrLinMst_Update() As Integer
 
-        Dim i_ret As Integer
         '変数の初期化
         Dim i_db_ret As Integer = 0
         Dim sb_sql As New StringBuilder
-        i_ret = 0
 
         Try
             ' Cut_Type_Conv must run first for the same reason as in T070UsrLinMst_Insert: the Set

@@ -447,8 +447,6 @@ Public Class TBL_TELMEVEX_T070MemberLinDic_Class
 
         Dim i_Ret As Integer = 0                        ' 関数戻り値
         Dim st_SQL As New StringBuilder()               ' SQL文文字列
-        Dim i_Getcnt As Integer = 0                     ' 更新レコード数
-        Dim s_day As String = ""
 
         Try
 
@@ -456,10 +454,6 @@ Public Class TBL_TELMEVEX_T070MemberLinDic_Class
             '　戻り値初期化（0:正常 -1:エラー）
             '-------------------------------------------------------------------
             i_Ret = -1
-
-            Dim dtNow As Date = Date.Now
-
-            s_day = (dtNow.Year * 10000 + dtNow.Month * 100 + dtNow.Day).ToString
 
             '-------------------------------------------------------------------
             '　SQL文の作成
@@ -523,7 +517,6 @@ Proc_End:
 
         Dim i_Ret As Integer = 0                        ' 関数戻り値
         Dim st_SQL As New StringBuilder()               ' SQL文文字列
-        Dim i_Getcnt As Integer = 0                     ' 更新レコード数
         Dim s_day As String = ""
 
         Try
