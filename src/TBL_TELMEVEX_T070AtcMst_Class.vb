@@ -323,39 +323,39 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
     ''' <remarks>格納順_小項目_小項目<br></br>
     ''' 　　　　　　　　　　　　　　　　見出し的にコピペする</remarks>
     Public Sub Cat_Csv(ByRef s_P_Csvout_rec As String)
-        Dim sb_sqlstr As StringBuilder = New StringBuilder
+        Dim sb_line As StringBuilder = New StringBuilder
         Try
             s_P_Csvout_rec = ""
-            sb_sqlstr.Length = 0
+            sb_line.Length = 0
             ' Each field is wrapped in double quotes and joined by ",", and a Nothing field
             ' becomes an empty quoted field. The order here must match the indexes 0 to 11 read in
             ' Cut_Csv. For example, member "M1" and PC "P1" start the line as "M1","P1",.
-            sb_sqlstr.Append("""")
-            sb_sqlstr.Append(Replace(s_com_member_id, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_com_pc_id, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_login_group_id, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_login_user_id, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_kiji_cd, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_kiji_nm, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_bunrui_kbn, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_del_kbn, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_toroku_ymd, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_koshin_login_group_id, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_koshin_login_user_id, """", """"""))
-            sb_sqlstr.Append(""",""")
-            sb_sqlstr.Append(Replace(s_koshin_ymd, """", """"""))
-            sb_sqlstr.Append("""")
-            s_P_Csvout_rec = sb_sqlstr.ToString
+            sb_line.Append("""")
+            sb_line.Append(Replace(s_com_member_id, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_com_pc_id, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_login_group_id, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_login_user_id, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_kiji_cd, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_kiji_nm, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_bunrui_kbn, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_del_kbn, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_toroku_ymd, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_koshin_login_group_id, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_koshin_login_user_id, """", """"""))
+            sb_line.Append(""",""")
+            sb_line.Append(Replace(s_koshin_ymd, """", """"""))
+            sb_line.Append("""")
+            s_P_Csvout_rec = sb_line.ToString
         Catch ex As Exception
             MsgBox(ex.Message, 0, "例外発生R012")
         Finally
@@ -371,14 +371,14 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
     Public Sub Cut_Csv(ByVal s_P_Csvin_rec As String _
                        , ByVal s_P_com_member_id As String _
                        , ByVal s_P_com_pc_id As String)
-        Dim s_Col_t_type(256) As String
-        Dim i_idx As Integer = 0
+        Dim s_col(256) As String
+        Dim i_col_cnt As Integer = 0
 
         Try
 
-            ccDbtool.Cut_Csv(s_P_Csvin_rec, s_Col_t_type, 256, i_idx)
-            ccDbtool.Cut_Csv_Item(s_com_member_id, s_Col_t_type, i_idx, 0)
-            ccDbtool.Cut_Csv_Item(s_com_pc_id, s_Col_t_type, i_idx, 1)
+            ccDbtool.Cut_Csv(s_P_Csvin_rec, s_col, 256, i_col_cnt)
+            ccDbtool.Cut_Csv_Item(s_com_member_id, s_col, i_col_cnt, 0)
+            ccDbtool.Cut_Csv_Item(s_com_pc_id, s_col, i_col_cnt, 1)
 
             ' Both IDs are taken from the parameters only when the CSV gives no member ID. In that
             ' case the PC ID read from the CSV is replaced as well.
@@ -387,16 +387,16 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
                 s_com_pc_id = s_P_com_pc_id
             End If
             '文字列_範囲見出し(記事分類マスタ)
-            ccDbtool.Cut_Csv_Item(s_login_group_id, s_Col_t_type, i_idx, 2)
-            ccDbtool.Cut_Csv_Item(s_login_user_id, s_Col_t_type, i_idx, 3)
-            ccDbtool.Cut_Csv_Item(s_kiji_cd, s_Col_t_type, i_idx, 4)
-            ccDbtool.Cut_Csv_Item(s_kiji_nm, s_Col_t_type, i_idx, 5)
-            ccDbtool.Cut_Csv_Item(s_bunrui_kbn, s_Col_t_type, i_idx, 6)
-            ccDbtool.Cut_Csv_Item(s_del_kbn, s_Col_t_type, i_idx, 7)
-            ccDbtool.Cut_Csv_Item(s_toroku_ymd, s_Col_t_type, i_idx, 8)
-            ccDbtool.Cut_Csv_Item(s_koshin_login_group_id, s_Col_t_type, i_idx, 9)
-            ccDbtool.Cut_Csv_Item(s_koshin_login_user_id, s_Col_t_type, i_idx, 10)
-            ccDbtool.Cut_Csv_Item(s_koshin_ymd, s_Col_t_type, i_idx, 11)
+            ccDbtool.Cut_Csv_Item(s_login_group_id, s_col, i_col_cnt, 2)
+            ccDbtool.Cut_Csv_Item(s_login_user_id, s_col, i_col_cnt, 3)
+            ccDbtool.Cut_Csv_Item(s_kiji_cd, s_col, i_col_cnt, 4)
+            ccDbtool.Cut_Csv_Item(s_kiji_nm, s_col, i_col_cnt, 5)
+            ccDbtool.Cut_Csv_Item(s_bunrui_kbn, s_col, i_col_cnt, 6)
+            ccDbtool.Cut_Csv_Item(s_del_kbn, s_col, i_col_cnt, 7)
+            ccDbtool.Cut_Csv_Item(s_toroku_ymd, s_col, i_col_cnt, 8)
+            ccDbtool.Cut_Csv_Item(s_koshin_login_group_id, s_col, i_col_cnt, 9)
+            ccDbtool.Cut_Csv_Item(s_koshin_login_user_id, s_col, i_col_cnt, 10)
+            ccDbtool.Cut_Csv_Item(s_koshin_ymd, s_col, i_col_cnt, 11)
 
         Catch ex As Exception
             MsgBox(ex.Message, 0, "例外発生R013")

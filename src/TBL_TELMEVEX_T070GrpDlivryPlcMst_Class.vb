@@ -502,7 +502,7 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
     '********************************************************************************
     Private Function Cut_All_String( _
                      ByRef dt_P_T070GrpDlivryPlcMst As DataTable, ByVal i_P_row As Integer) As Integer
-        Dim s_col_name() As String
+        Dim s_col_data() As String
 
         Cut_All_String = 0
         Try
@@ -512,24 +512,24 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
                (dt_P_T070GrpDlivryPlcMst.Rows.Count < i_P_row) Then
                 Cut_All_String = -1
             Else
-                ReDim s_col_name(dt_P_T070GrpDlivryPlcMst.Columns.Count)
-                ccDbtool.Cut_All_String(dt_P_T070GrpDlivryPlcMst, s_Col_type, i_P_row, s_col_name)
+                ReDim s_col_data(dt_P_T070GrpDlivryPlcMst.Columns.Count)
+                ccDbtool.Cut_All_String(dt_P_T070GrpDlivryPlcMst, s_Col_type, i_P_row, s_col_data)
                 ' Indexes 0 to 12 follow the column order of T070GrpDlivryPlcMst_Select. A
                 ' six-column table, like the one from Select_key_check, makes index 7 throw, and
                 ' the method returns -1 after a message box.
-                s_com_member_id = s_col_name(0)
-                s_com_pc_id = s_col_name(1)
-                s_login_group_id = s_col_name(2)
-                s_login_user_id = s_col_name(3)
-                s_todoke_group_cd = s_col_name(4)
-                s_todoke_group_nm = s_col_name(5)
-                s_sort_seq = s_col_name(6)
-                s_kokyaku_long_cd = s_col_name(7)
-                s_del_kbn = s_col_name(8)
-                s_toroku_ymd = s_col_name(9)
-                s_koshin_login_group_id = s_col_name(10)
-                s_koshin_login_user_id = s_col_name(11)
-                s_koshin_ymd = s_col_name(12)
+                s_com_member_id = s_col_data(0)
+                s_com_pc_id = s_col_data(1)
+                s_login_group_id = s_col_data(2)
+                s_login_user_id = s_col_data(3)
+                s_todoke_group_cd = s_col_data(4)
+                s_todoke_group_nm = s_col_data(5)
+                s_sort_seq = s_col_data(6)
+                s_kokyaku_long_cd = s_col_data(7)
+                s_del_kbn = s_col_data(8)
+                s_toroku_ymd = s_col_data(9)
+                s_koshin_login_group_id = s_col_data(10)
+                s_koshin_login_user_id = s_col_data(11)
+                s_koshin_ymd = s_col_data(12)
                 Cut_All_String = 0
             End If
         Catch ex As Exception
@@ -571,29 +571,29 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
     '  End
     '********************************************************************************
     Public Sub Cat_Csv(ByRef s_P_Csvout_rec As String)
-        Dim sqlstr As New StringBuilder
+        Dim sb_line As New StringBuilder
 
         Try
             ' Cleared first so a failure part way through returns "" rather than a partial line.
             s_P_Csvout_rec = ""
-            sqlstr.Length = 0
+            sb_line.Length = 0
             ' Each value is written inside double quotes, with any quote in it doubled. The
             ' 13-field order here must match the indexes 0 to 12 read by Cut_Csv so a line written
             ' here can be read back.
-            sqlstr.Append("""" & Replace(s_com_member_id, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_com_pc_id, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_login_group_id, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_login_user_id, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_todoke_group_cd, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_todoke_group_nm, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_sort_seq, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_kokyaku_long_cd, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_del_kbn, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_toroku_ymd, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_koshin_login_group_id, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_koshin_login_user_id, """", """""") & """,")
-            sqlstr.Append("""" & Replace(s_koshin_ymd, """", """""") & """")
-            s_P_Csvout_rec = sqlstr.ToString
+            sb_line.Append("""" & Replace(s_com_member_id, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_com_pc_id, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_login_group_id, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_login_user_id, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_todoke_group_cd, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_todoke_group_nm, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_sort_seq, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_kokyaku_long_cd, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_del_kbn, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_toroku_ymd, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_koshin_login_group_id, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_koshin_login_user_id, """", """""") & """,")
+            sb_line.Append("""" & Replace(s_koshin_ymd, """", """""") & """")
+            s_P_Csvout_rec = sb_line.ToString
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5072")
         Finally
@@ -611,15 +611,15 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
     Public Sub Cut_Csv(ByVal s_P_Csvin_rec As String, ByVal s_P_com_member_id As String, ByVal s_P_com_pc_id As String)
         ' The upper bound is 256, giving 257 slots, and 256 is passed to ccDbtool as the limit.
         Dim s_rec(256) As String
-        Dim i_s_rec As Integer = 0
+        Dim i_rec_cnt As Integer = 0
 
         Try
-            ccDbtool.Cut_Csv(s_P_Csvin_rec, s_rec, 256, i_s_rec)
+            ccDbtool.Cut_Csv(s_P_Csvin_rec, s_rec, 256, i_rec_cnt)
 
             ' Member and PC ids are read first because the fallback below depends on them.
-            ccDbtool.Cut_Csv_Item(s_com_member_id, s_rec, i_s_rec, 0)
+            ccDbtool.Cut_Csv_Item(s_com_member_id, s_rec, i_rec_cnt, 0)
 
-            ccDbtool.Cut_Csv_Item(s_com_pc_id, s_rec, i_s_rec, 1)
+            ccDbtool.Cut_Csv_Item(s_com_pc_id, s_rec, i_rec_cnt, 1)
 
             ' Only an empty member id triggers the fallback. When it does, the PC id is also
             ' replaced by the caller's value, even if the line had one.
@@ -629,17 +629,17 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
             End If
 
             ' Indexes 2 to 12 follow the field order written by Cat_Csv.
-            ccDbtool.Cut_Csv_Item(s_login_group_id, s_rec, i_s_rec, 2)
-            ccDbtool.Cut_Csv_Item(s_login_user_id, s_rec, i_s_rec, 3)
-            ccDbtool.Cut_Csv_Item(s_todoke_group_cd, s_rec, i_s_rec, 4)
-            ccDbtool.Cut_Csv_Item(s_todoke_group_nm, s_rec, i_s_rec, 5)
-            ccDbtool.Cut_Csv_Item(s_sort_seq, s_rec, i_s_rec, 6)
-            ccDbtool.Cut_Csv_Item(s_kokyaku_long_cd, s_rec, i_s_rec, 7)
-            ccDbtool.Cut_Csv_Item(s_del_kbn, s_rec, i_s_rec, 8)
-            ccDbtool.Cut_Csv_Item(s_toroku_ymd, s_rec, i_s_rec, 9)
-            ccDbtool.Cut_Csv_Item(s_koshin_login_group_id, s_rec, i_s_rec, 10)
-            ccDbtool.Cut_Csv_Item(s_koshin_login_user_id, s_rec, i_s_rec, 11)
-            ccDbtool.Cut_Csv_Item(s_koshin_ymd, s_rec, i_s_rec, 12)
+            ccDbtool.Cut_Csv_Item(s_login_group_id, s_rec, i_rec_cnt, 2)
+            ccDbtool.Cut_Csv_Item(s_login_user_id, s_rec, i_rec_cnt, 3)
+            ccDbtool.Cut_Csv_Item(s_todoke_group_cd, s_rec, i_rec_cnt, 4)
+            ccDbtool.Cut_Csv_Item(s_todoke_group_nm, s_rec, i_rec_cnt, 5)
+            ccDbtool.Cut_Csv_Item(s_sort_seq, s_rec, i_rec_cnt, 6)
+            ccDbtool.Cut_Csv_Item(s_kokyaku_long_cd, s_rec, i_rec_cnt, 7)
+            ccDbtool.Cut_Csv_Item(s_del_kbn, s_rec, i_rec_cnt, 8)
+            ccDbtool.Cut_Csv_Item(s_toroku_ymd, s_rec, i_rec_cnt, 9)
+            ccDbtool.Cut_Csv_Item(s_koshin_login_group_id, s_rec, i_rec_cnt, 10)
+            ccDbtool.Cut_Csv_Item(s_koshin_login_user_id, s_rec, i_rec_cnt, 11)
+            ccDbtool.Cut_Csv_Item(s_koshin_ymd, s_rec, i_rec_cnt, 12)
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5073")
         Finally
