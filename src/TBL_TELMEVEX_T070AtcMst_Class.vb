@@ -99,7 +99,7 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
         Dim sb_sqlstr As StringBuilder = New StringBuilder
 
         Try
-            i_rtn = -1
+            i_rtn = DB_ERROR
             ' This must run before the SQL is built, because it fills empty dates and rewrites
             ' both date fields in place.
             Cut_Type_Conv()
@@ -138,19 +138,19 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
             i_rtn = ccDbtool.SqlExecuteNoQuery(sb_sqlstr.ToString)
             ' The mapping is the same as in Update: -100 or below means an exception, and zero or
             ' more means success.
-            If i_rtn <= -100 Then
-                i_rtn = -100 '例外発生
-            ElseIf i_rtn >= 0 Then
-                i_rtn = 0 '成功
+            If i_rtn <= DB_NG Then
+                i_rtn = DB_NG '例外発生
+            ElseIf i_rtn >= DB_OK Then
+                i_rtn = DB_OK '成功
             Else
-                i_rtn = -1 '該当なし
+                i_rtn = DB_ERROR '該当なし
             End If
 
         Catch ex As Exception
             ' The message box blocks until it is dismissed, and only then does the caller receive
             ' -100.
             MsgBox(ex.Message, 0, "例外発生5003")
-            i_rtn = -100
+            i_rtn = DB_NG
         Finally
 
 
@@ -168,7 +168,7 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
         Dim sb_sqlstr As StringBuilder = New StringBuilder
 
         Try
-            i_rtn = -1
+            i_rtn = DB_ERROR
             Cut_Type_Conv()
 
             sb_sqlstr.Length = 0
@@ -196,17 +196,17 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
             ' Any result of zero or more maps to 0, so an update that matched no row still reports
             ' success. T070AtcMst_Select_key_check is what tells whether the row exists. For
             ' example, -150 gives -100, 0 gives 0 and -5 gives -1.
-            If i_rtn <= -100 Then
-                i_rtn = -100 '例外発生
-            ElseIf i_rtn >= 0 Then
-                i_rtn = 0 '成功
+            If i_rtn <= DB_NG Then
+                i_rtn = DB_NG '例外発生
+            ElseIf i_rtn >= DB_OK Then
+                i_rtn = DB_OK '成功
             Else
-                i_rtn = -1 '該当なし
+                i_rtn = DB_ERROR '該当なし
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, 0, "例外発生5004")
-            i_rtn = -100
+            i_rtn = DB_NG
         Finally
 
 
@@ -255,7 +255,7 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
         Dim i_sql_rtn As Integer
 
         Try
-            i_rtn = -1
+            i_rtn = DB_ERROR
 
             sb_sqlstr.Length = 0
             sb_sqlstr.Append("Select ")
@@ -280,17 +280,17 @@ Public Class TBL_TELMEVEX_T070AtcMst_Class
             ' Unlike Insert and Update, a positive SqlSelect result is passed back unchanged
             ' rather than mapped to 0. Zero becomes -1, so callers should test for a value above
             ' 0.
-            If i_sql_rtn <= -100 Then
-                i_rtn = -100 '例外発生
+            If i_sql_rtn <= DB_NG Then
+                i_rtn = DB_NG '例外発生
             ElseIf i_sql_rtn > 0 Then
                 i_rtn = i_sql_rtn
             Else
-                i_rtn = -1 '該当なし
+                i_rtn = DB_ERROR '該当なし
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, 0, "例外発生5006")
-            i_rtn = -100
+            i_rtn = DB_NG
         Finally
 
 

@@ -218,7 +218,7 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
 
         '***** DB Access *****
         Try
-            l_ret = -1      '0以外は全部エラーにする
+            l_ret = DB_ERROR      '0以外は全部エラーにする
             '   日付項目の変換
             Call Cut_Type_Conv()
 
@@ -363,12 +363,12 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
             l_ret = ccDbtool.SqlExecuteNoQuery(s_SQL.ToString)
 
             ' Every result from -99 to -1 collapses to -1, so callers only ever see 0, -1 or -100.
-            If l_ret <= -100 Then       'DBのエラー
-                l_ret = -100
-            ElseIf l_ret >= 0 Then  '追加成功！
-                l_ret = 0
+            If l_ret <= DB_NG Then       'DBのエラー
+                l_ret = DB_NG
+            ElseIf l_ret >= DB_OK Then  '追加成功！
+                l_ret = DB_OK
             Else                    'それ以外
-                l_ret = -1
+                l_ret = DB_ERROR
             End If
 
 
@@ -376,7 +376,7 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
             ' After an exception the message box is shown first, then -1 is returned, the same
             ' code as a non-database failure.
             MsgBox(ex.Message, , "例外発生5023")
-            l_ret = -1
+            l_ret = DB_ERROR
         Finally
         End Try
 
@@ -399,7 +399,7 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
 
         '***** DB Access *****
         Try
-            l_ret = -1      '0以外は全部エラーにする
+            l_ret = DB_ERROR      '0以外は全部エラーにする
             '   日付項目の変換
             Call Cut_Type_Conv()
 
@@ -480,18 +480,18 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
 
             ' An affected count of 0 also maps to 0, so a key that matches no row is reported as
             ' success.
-            If l_ret <= -100 Then       'DBのエラー
-                l_ret = -100
-            ElseIf l_ret >= 0 Then  '更新成功！
-                l_ret = 0
+            If l_ret <= DB_NG Then       'DBのエラー
+                l_ret = DB_NG
+            ElseIf l_ret >= DB_OK Then  '更新成功！
+                l_ret = DB_OK
             Else                    'それ以外
-                l_ret = -1
+                l_ret = DB_ERROR
             End If
 
 
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5024")
-            l_ret = -1
+            l_ret = DB_ERROR
         Finally
         End Try
         Return l_ret
@@ -554,7 +554,7 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
         '***** DB Access *****
         Try
             ' No date conversion happens here, because only the key fields are used.
-            l_ret = -1      '0以外は全部エラーにする
+            l_ret = DB_ERROR      '0以外は全部エラーにする
             s_SQL.Length = 0
             s_SQL.Append("Select ")
             s_SQL.Append(" [T070CliMst].[com_member_id],")
@@ -579,19 +579,19 @@ Public Class TBL_TELMEVEX_T070CliMst_Class
             ' only meaningful when the result is positive.
             l_Dtl = ccDbtool.SqlSelect(s_SQL.ToString, dt_P_T070CliMst)
 
-            If l_Dtl <= -100 Then    'DBのエラー
-                l_ret = -100
+            If l_Dtl <= DB_NG Then    'DBのエラー
+                l_ret = DB_NG
             ElseIf l_Dtl > 0 Then
                 l_ret = l_Dtl
             Else
                 ' Zero, meaning no matching row, returns -1, the same code as an exception or
                 ' other failure. The return value alone cannot tell "not found" from "failed".
-                l_ret = -1
+                l_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5026")
-            l_ret = -1
+            l_ret = DB_ERROR
         Finally
 
         End Try

@@ -90,7 +90,7 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
         Dim sb_sql As New StringBuilder
 
         Try
-            i_num = -1
+            i_num = DB_ERROR
 
             '----------------------------------------------------------------------
             '削除条件の設定
@@ -110,24 +110,24 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             i_num = ccDbtool.SqlExecuteNoQuery(sb_sql.ToString())
             ' This collapses the tool's result into three codes. For example, -150 becomes -100,
             ' -5 becomes -1, and 3 becomes 0.
-            If (-100 >= i_num) Then
+            If (DB_NG >= i_num) Then
                 '-100以下のリターン値ならば
-                i_num = -100
+                i_num = DB_NG
                 Exit Try
-            ElseIf (0 <= i_num) Then
+            ElseIf (DB_OK <= i_num) Then
                 '0以上のリターン値ならば、正常終了
-                i_num = 0
+                i_num = DB_OK
                 Exit Try
             Else
                 '上記以外は、異常終了
-                i_num = -1
+                i_num = DB_ERROR
                 Exit Try
             End If
         Catch oExcept As Exception
             MsgBox(oExcept.Message, MsgBoxStyle.OkOnly, "例外発生5042")
             ' Exceptions are reported as -100, the same code as failures returned by the database
             ' tool. The message box has already been shown by then.
-            i_num = -100
+            i_num = DB_NG
         Finally
 
         End Try
@@ -155,7 +155,7 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
         Dim sb_sql As New StringBuilder
 
         Try
-            i_num = -1
+            i_num = DB_ERROR
 
             '----------------------------------------------------------------------
             'データ挿入
@@ -202,23 +202,23 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             ' If no source rows match, nothing is inserted and the result is still 0. Callers
             ' cannot tell a copy of zero rows from a copy that found data.
             i_num = ccDbtool.SqlExecuteNoQuery(sb_sql.ToString())
-            If (-100 >= i_num) Then
+            If (DB_NG >= i_num) Then
                 '-100以下のリターン値ならば
-                i_num = -100
+                i_num = DB_NG
                 Exit Try
-            ElseIf (0 <= i_num) Then
+            ElseIf (DB_OK <= i_num) Then
                 '0以上のリターン値ならば、正常終了
-                i_num = 0
+                i_num = DB_OK
                 Exit Try
             Else
                 '上記以外は、異常終了
-                i_num = -1
+                i_num = DB_ERROR
                 Exit Try
             End If
         Catch oExcept As Exception
             MsgBox(oExcept.Message, MsgBoxStyle.OkOnly, "例外発生5043")
             ' Exceptions are reported as -100, the same as failures returned by the database tool.
-            i_num = -100
+            i_num = DB_NG
         Finally
 
         End Try
@@ -271,7 +271,7 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
         Dim i_cnt As Integer = 0
 
         Try
-            i_num = -1
+            i_num = DB_ERROR
 
             '----------------------------------------------------------------------
             'データ選択
@@ -296,9 +296,9 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
             ' A positive result is the row count. Zero rows returns -1, the same code as a tool
             ' result between -99 and -1, so "not found" and that kind of failure look alike to the
             ' caller.
-            If (-100 >= i_cnt) Then
+            If (DB_NG >= i_cnt) Then
                 '-100以下のリターン値ならば
-                i_num = -100
+                i_num = DB_NG
                 Exit Try
             ElseIf (0 < i_cnt) Then
                 'プラスのリターン値なら、その値がデータの件数
@@ -306,13 +306,13 @@ Public Class TBL_TELMEVEX_T070CndSummary_Class
                 Exit Try
             Else
                 '上記以外は、異常終了
-                i_num = -1
+                i_num = DB_ERROR
                 Exit Try
             End If
         Catch oExcept As Exception
             MsgBox(oExcept.Message, MsgBoxStyle.OkOnly, "例外発生5045")
             ' Exceptions are reported as -100, like the failures returned by SqlSelect.
-            i_num = -100
+            i_num = DB_NG
         Finally
 
         End Try

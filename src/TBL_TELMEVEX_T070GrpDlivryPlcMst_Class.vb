@@ -128,7 +128,7 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
         ' Only a placeholder; the Finally block always replaces it with rtn.
         T070GrpDlivryPlcMst_Insert = 0
         Try
-            rtn = -1
+            rtn = DB_ERROR
 
             ' Must run before the SQL is built. i_sort_seq is set only here, and empty or
             ' unparsable dates become the current time.
@@ -180,20 +180,20 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
             ' Results of -100 or below are reported as -100, other negatives as -1, and any value
             ' of zero or more as 0. The caller never sees a count, and -100 comes only from the
             ' database layer, since an exception gives -1.
-            If rtn <= -100 Then                                         ''exec SQL error check 
-                rtn = -100
+            If rtn <= DB_NG Then                                         ''exec SQL error check 
+                rtn = DB_NG
             Else
-                If rtn >= 0 Then
-                    rtn = 0
+                If rtn >= DB_OK Then
+                    rtn = DB_OK
                 Else
-                    rtn = -1
+                    rtn = DB_ERROR
                 End If
             End If
 
         Catch ex As Exception
             ' Exceptions give -1, not -100.
             MsgBox(ex.Message, , "例外発生5063")
-            rtn = -1
+            rtn = DB_ERROR
         Finally
             T070GrpDlivryPlcMst_Insert = rtn
         End Try
@@ -214,7 +214,7 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
 
         T070GrpDlivryPlcMst_Update = 0
         Try
-            rtn = -1
+            rtn = DB_ERROR
 
             Cut_Type_Conv()                             'チェック、フォーマットされた項目をまとめる.
 
@@ -248,18 +248,18 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
             '-----------------------------------------------------------------------
             rtn = ccDbtool.SqlExecuteNoQuery(sqlstr.ToString)
 
-            If rtn <= -100 Then                                         ''exec SQL error check 
-                rtn = -100
+            If rtn <= DB_NG Then                                         ''exec SQL error check 
+                rtn = DB_NG
             Else
-                If rtn >= 0 Then
-                    rtn = 0
+                If rtn >= DB_OK Then
+                    rtn = DB_OK
                 Else
-                    rtn = -1
+                    rtn = DB_ERROR
                 End If
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5064")
-            rtn = -1
+            rtn = DB_ERROR
         Finally
             T070GrpDlivryPlcMst_Update = rtn
         End Try
@@ -314,7 +314,7 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
 
         T070GrpDlivryPlcMst_Select_key_check = 0
         Try
-            rtn = -1
+            rtn = DB_ERROR
 
             '-----------------------------------------------------------------------
             '  create  SQL(SELECT)
@@ -343,20 +343,20 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
             '-----------------------------------------------------------------------
             '  exec SQL error check 
             '-----------------------------------------------------------------------
-            If tmp_rtn <= -100 Then                                     ''exec SQL error check
-                rtn = -100
+            If tmp_rtn <= DB_NG Then                                     ''exec SQL error check
+                rtn = DB_NG
             Else                                                        ''Sucess
                 ' Zero rows and the database layer's small negative codes both map to -1.
                 If tmp_rtn > 0 Then
                     rtn = tmp_rtn
 
                 Else                                                    ''処理件数０
-                    rtn = -1
+                    rtn = DB_ERROR
                 End If
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5066")
-            rtn = -1
+            rtn = DB_ERROR
         Finally
             T070GrpDlivryPlcMst_Select_key_check = rtn
         End Try
@@ -378,7 +378,7 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
 
         T070GrpDlivryPlcMst_Select = 0
         Try
-            rtn = -1
+            rtn = DB_ERROR
 
             '-----------------------------------------------------------------------
             '  create  SQL(SELECT)
@@ -424,8 +424,8 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
             '-----------------------------------------------------------------------
             '  exec SQL error check 
             '-----------------------------------------------------------------------
-            If tmp_rtn <= -100 Then                                     ''exec SQL error check
-                rtn = -100
+            If tmp_rtn <= DB_NG Then                                     ''exec SQL error check
+                rtn = DB_NG
             Else                                                        ''Sucess
                 If tmp_rtn > 0 Then
                     ' Column types are captured only when rows came back. An empty result keeps
@@ -434,12 +434,12 @@ Public Class TBL_TELMEVEX_T070GrpDlivryPlcMst_Class
 
                     rtn = tmp_rtn
                 Else                                                    ''処理件数０
-                    rtn = -1
+                    rtn = DB_ERROR
                 End If
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5067")
-            rtn = -1
+            rtn = DB_ERROR
         Finally
             T070GrpDlivryPlcMst_Select = rtn
         End Try

@@ -56,7 +56,7 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
         Dim sbSql As New System.Text.StringBuilder
 
         Try
-            iReturn = -1
+            iReturn = DB_ERROR
             '削除SQL文組み立て
             sbSql.Length = 0
             sbSql.Append("Delete ")
@@ -75,16 +75,16 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
 
             ' Any non-negative count maps to 0, so deleting when the user has no settings still
             ' counts as success; -100 and below map to the exception code, other negatives to -1.
-            If iReturn <= -100 Then
-                iReturn = -100
-            ElseIf iReturn >= 0 Then
-                iReturn = 0
+            If iReturn <= DB_NG Then
+                iReturn = DB_NG
+            ElseIf iReturn >= DB_OK Then
+                iReturn = DB_OK
             Else
-                iReturn = -1
+                iReturn = DB_ERROR
             End If
         Catch exc As Exception
             MsgBox(exc.Message, , "例外発生5142")
-            iReturn = -100
+            iReturn = DB_NG
         Finally
         End Try
 
@@ -104,7 +104,7 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
         Dim sbSql As New System.Text.StringBuilder
 
         Try
-            iReturn = -1
+            iReturn = DB_ERROR
             '複製SQL文組み立て
             sbSql.Length = 0
             ' The insert names no columns, so this select list must keep the table's column order
@@ -142,16 +142,16 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
 
             ' The copied row count is dropped, so copying from a user with no settings returns 0
             ' rather than an error.
-            If iReturn <= -100 Then
-                iReturn = -100
-            ElseIf iReturn >= 0 Then
-                iReturn = 0
+            If iReturn <= DB_NG Then
+                iReturn = DB_NG
+            ElseIf iReturn >= DB_OK Then
+                iReturn = DB_OK
             Else
-                iReturn = -1
+                iReturn = DB_ERROR
             End If
         Catch exc As Exception
             MsgBox(exc.Message, , "例外発生5143")
-            iReturn = -100
+            iReturn = DB_NG
         Finally
         End Try
 
@@ -178,7 +178,7 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
         Dim iRowCount As Integer = 0
 
         Try
-            iReturn = -1
+            iReturn = DB_ERROR
             '取得SQL文組み立て
             sbSql.Length = 0
             sbSql.Append("Select ")
@@ -199,17 +199,17 @@ Public Class TBL_TELMEVEX_T070MstPrintrStg_Class
 
             ' Only a positive result means the key exists, and it is the matching row count; no
             ' match returns -1, the same value as an error, so callers cannot tell the two apart.
-            If iRowCount <= -100 Then
-                iReturn = -100
+            If iRowCount <= DB_NG Then
+                iReturn = DB_NG
             ElseIf iRowCount > 0 Then
                 iReturn = iRowCount
             Else
-                iReturn = -1
+                iReturn = DB_ERROR
             End If
 
         Catch exc As Exception
             MsgBox(exc.Message, , "例外発生5145")
-            iReturn = -100
+            iReturn = DB_NG
         Finally
         End Try
 

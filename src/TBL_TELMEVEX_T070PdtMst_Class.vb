@@ -157,7 +157,7 @@ Public Class TBL_TELMEVEX_T070PdtMst_Class
         Dim sb_sqlstr As StringBuilder = New StringBuilder
         Dim i_ret As Integer = 0
         Try
-            i_stat = -1
+            i_stat = DB_ERROR
             ' This must run before the values list is built. The private integers are only
             ' refreshed here, and without it they would keep the previous call's numbers or 0.
             Cut_Type_Conv()
@@ -252,16 +252,16 @@ Public Class TBL_TELMEVEX_T070PdtMst_Class
             i_ret = ccDbtool.SqlExecuteNoQuery(sb_sqlstr.ToString)
             ' Results of -100 or below are passed on as -100, so callers can tell a database
             ' failure from an ordinary -1.
-            If (i_ret <= -100) Then
-                i_stat = -100
-            ElseIf (i_ret >= 0) Then
-                i_stat = 0
+            If (i_ret <= DB_NG) Then
+                i_stat = DB_NG
+            ElseIf (i_ret >= DB_OK) Then
+                i_stat = DB_OK
             Else
-                i_stat = -1
+                i_stat = DB_ERROR
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5163")
-            i_stat = -100
+            i_stat = DB_NG
         Finally
 
         End Try
@@ -278,7 +278,7 @@ Public Class TBL_TELMEVEX_T070PdtMst_Class
         Dim sb_sqlstr As StringBuilder = New StringBuilder
         Dim i_ret As Integer = 0
         Try
-            i_stat = -1
+            i_stat = DB_ERROR
             Cut_Type_Conv()
             sb_sqlstr.Length = 0
 
@@ -330,16 +330,16 @@ Public Class TBL_TELMEVEX_T070PdtMst_Class
             sb_sqlstr.Append(" [T070PdtMst].[login_user_id] = " + DbHelper.GetSqlCharForString(s_login_user_id) + " AND")
             sb_sqlstr.Append(" [T070PdtMst].[shohin_cd] = " + DbHelper.GetSqlCharForString(s_shohin_cd))
             i_ret = ccDbtool.SqlExecuteNoQuery(sb_sqlstr.ToString)
-            If (i_ret <= -100) Then
-                i_stat = -100
-            ElseIf (i_ret >= 0) Then
-                i_stat = 0
+            If (i_ret <= DB_NG) Then
+                i_stat = DB_NG
+            ElseIf (i_ret >= DB_OK) Then
+                i_stat = DB_OK
             Else
-                i_stat = -1
+                i_stat = DB_ERROR
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5164")
-            i_stat = -100
+            i_stat = DB_NG
         Finally
 
         End Try
@@ -399,7 +399,7 @@ Public Class TBL_TELMEVEX_T070PdtMst_Class
         Dim sb_sqlstr As StringBuilder = New StringBuilder
         Dim i_ret As Integer = 0
         Try
-            i_stat = -1
+            i_stat = DB_ERROR
             sb_sqlstr.Length = 0
 
             sb_sqlstr.Append("Select ")
@@ -419,18 +419,18 @@ Public Class TBL_TELMEVEX_T070PdtMst_Class
             i_ret = ccDbtool.SqlSelect(sb_sqlstr.ToString, dt_P_T070PdtMst)
             ' Only a value above zero counts as found. A return of 0 falls through to -1 together
             ' with the other negatives above -100.
-            If (i_ret <= -100) Then
-                i_stat = -100
+            If (i_ret <= DB_NG) Then
+                i_stat = DB_NG
             ElseIf (i_ret > 0) Then
                 '正常データ
                 i_stat = i_ret
             Else
                 'データなし
-                i_stat = -1
+                i_stat = DB_ERROR
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5166")
-            i_stat = -100
+            i_stat = DB_NG
         Finally
 
         End Try

@@ -162,7 +162,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 		Dim sql As New Text.StringBuilder
 
 		Try
-			ret = -1
+			ret = DB_ERROR
 			sql.Length = 0
 			sql.Append("Delete ")
 			sql.Append(" From")
@@ -175,19 +175,19 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 			ret = Me.ccDbtool.SqlExecuteNoQuery(sql.ToString)
 			' Database failure. The catch below also returns -100, so the caller cannot tell an
 			' exception from a failed statement.
-			If ret <= -100 Then
-				ret = -100
+			If ret <= DB_NG Then
+				ret = DB_NG
 				Exit Try
 			End If
-			If ret >= 0 Then
-				ret = 0
+			If ret >= DB_OK Then
+				ret = DB_OK
 				Exit Try
 			End If
-			ret = -1
+			ret = DB_ERROR
 			Exit Try
 		Catch ex As Exception
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5183")
-			ret = -100
+			ret = DB_NG
 		Finally
 		End Try
 		Return (ret)
@@ -205,7 +205,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 		Dim sql As New Text.StringBuilder
 
 		Try
-			ret = -1
+			ret = DB_ERROR
 
 			sql.Length = 0
 			sql.Append("Insert into [T070PodStg] ")
@@ -333,19 +333,19 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 
 
 			ret = Me.ccDbtool.SqlExecuteNoQuery(sql.ToString)
-			If ret <= -100 Then
-				ret = -100
+			If ret <= DB_NG Then
+				ret = DB_NG
 				Exit Try
 			End If
-			If ret >= 0 Then
-				ret = 0
+			If ret >= DB_OK Then
+				ret = DB_OK
 				Exit Try
 			End If
-			ret = -1
+			ret = DB_ERROR
 			Exit Try
 		Catch ex As Exception
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5184")
-			ret = -100
+			ret = DB_NG
 		Finally
 		End Try
 		Return (ret)
@@ -361,7 +361,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 		Dim sql As New Text.StringBuilder
 
 		Try
-			ret = -1
+			ret = DB_ERROR
 			Call Cut_Type_Conv()
 			sql.Length = 0
 			sql.Append("Insert into [T070PodStg] ")
@@ -480,20 +480,20 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 			sql.Append(" )")
 
 			ret = Me.ccDbtool.SqlExecuteNoQuery(sql.ToString)
-			If ret <= -100 Then
-				ret = -100
+			If ret <= DB_NG Then
+				ret = DB_NG
 				Exit Try
 			End If
-			If ret >= 0 Then
-				ret = 0
+			If ret >= DB_OK Then
+				ret = DB_OK
 				Exit Try
 			End If
-			ret = -1
+			ret = DB_ERROR
 			Exit Try
 		Catch ex As Exception
 			' Unlike Delete and the copy, an exception here returns -1, not -100.
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5185")
-			ret = -1
+			ret = DB_ERROR
 		Finally
 		End Try
 		Return (ret)
@@ -510,7 +510,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 		Dim sql As New Text.StringBuilder
 
 		Try
-			ret = -1
+			ret = DB_ERROR
 			Call Cut_Type_Conv()
 			sql.Length = 0
 			sql.Append("Update [T070PodStg] ")
@@ -571,19 +571,19 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 			sql.Append(" [T070PodStg].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
 
 			ret = Me.ccDbtool.SqlExecuteNoQuery(sql.ToString)
-			If ret <= -100 Then
-				ret = -100
+			If ret <= DB_NG Then
+				ret = DB_NG
 				Exit Try
 			End If
-			If ret >= 0 Then
-				ret = 0
+			If ret >= DB_OK Then
+				ret = DB_OK
 				Exit Try
 			End If
-			ret = -1
+			ret = DB_ERROR
 			Exit Try
 		Catch ex As Exception
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5186")
-			ret = -1
+			ret = DB_ERROR
 		Finally
 		End Try
 		Return (ret)
@@ -629,7 +629,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 
 		record_cnt = 0
 		Try
-			ret = -1
+			ret = DB_ERROR
 			sql.Length = 0
 			sql.Append("Select ")
 			sql.Append(" [T070PodStg].[com_member_id],")
@@ -642,19 +642,19 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 			sql.Append(" [T070PodStg].[com_pc_id] = " & SqlHelper.GetSqlCharForString(s_com_pc_id) & " AND")
 			sql.Append(" [T070PodStg].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
 			record_cnt = ccDbtool.SqlSelect(sql.ToString, dt_P_T070PodStg)
-			If record_cnt <= -100 Then
-				ret = -100
+			If record_cnt <= DB_NG Then
+				ret = DB_NG
 				Exit Try
 			End If
 			If record_cnt > 0 Then
 				ret = record_cnt
 				Exit Try
 			End If
-			ret = -1
+			ret = DB_ERROR
 			Exit Try
 		Catch ex As Exception
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5188")
-			ret = -100
+			ret = DB_NG
 		Finally
 		End Try
 		Return (ret)
@@ -672,7 +672,7 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 
 		record_cnt = 0
 		Try
-			ret = -1
+			ret = DB_ERROR
 			sql.Length = 0
 			' Cut_All_String reads values by position. This column order fixes the indexes 0 to 49
 			' used there, so reordering or inserting a column here means renumbering every
@@ -737,8 +737,8 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 			sql.Append(" [T070PodStg].[com_pc_id] = " & SqlHelper.GetSqlCharForString(s_com_pc_id) & " AND")
 			sql.Append(" [T070PodStg].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
 			record_cnt = ccDbtool.SqlSelect(sql.ToString, dt_P_T070PodStg)
-			If record_cnt <= -100 Then
-				ret = -100
+			If record_cnt <= DB_NG Then
+				ret = DB_NG
 				Exit Try
 			End If
 			If record_cnt > 0 Then
@@ -746,11 +746,11 @@ Public Class TBL_TELMEVEX_T070PodStg_Class
 				ret = record_cnt
 				Exit Try
 			End If
-			ret = -1
+			ret = DB_ERROR
 			Exit Try
 		Catch ex As Exception
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5189")
-			ret = -1
+			ret = DB_ERROR
 		Finally
 		End Try
 		Return (ret)

@@ -94,7 +94,7 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
 
         Try
             '初期化
-            T070PrtLblCnfMst_Delete = -1
+            T070PrtLblCnfMst_Delete = DB_ERROR
             s_sql.Length = 0
 
             '---------------------------------------------------------------------------------------------------------------------
@@ -114,23 +114,23 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
             ' -100 and below collapse to -100, so callers can test for a database error
             ' against one value. Non-negative results become 0, and anything from -99 to -1
             ' falls through to -1. Examples: 2 gives 0, -120 gives -100, -3 gives -1.
-            If T070PrtLblCnfMst_Delete <= -100 Then
-                T070PrtLblCnfMst_Delete = -100
+            If T070PrtLblCnfMst_Delete <= DB_NG Then
+                T070PrtLblCnfMst_Delete = DB_NG
                 Exit Function
             Else
-                If T070PrtLblCnfMst_Delete >= 0 Then
-                    T070PrtLblCnfMst_Delete = 0
+                If T070PrtLblCnfMst_Delete >= DB_OK Then
+                    T070PrtLblCnfMst_Delete = DB_OK
                     Exit Function
                 End If
             End If
-            T070PrtLblCnfMst_Delete = -1
+            T070PrtLblCnfMst_Delete = DB_ERROR
 
             Exit Function
         Catch ex As Exception
             ' An exception is shown to the user and then returned as -100. Callers see the
             ' same code for an exception as for a database error reported by ccDbtool.
             MsgBox(ex.Message, , "例外発生5202")
-            T070PrtLblCnfMst_Delete = -100
+            T070PrtLblCnfMst_Delete = DB_NG
         Finally
         End Try
     End Function
@@ -149,7 +149,7 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
 
         Try
             '初期化
-            T070PrtLblCnfMst_Insert_copy = -1
+            T070PrtLblCnfMst_Insert_copy = DB_ERROR
             s_sql.Length = 0
 
             '---------------------------------------------------------------------------------------------------------------------
@@ -231,23 +231,23 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
             ' Any non-negative result counts as success and becomes 0, so a copy whose source
             ' matches nothing still returns 0. Examples: 3 gives 0, -150 gives -100, -5 gives
             ' -1.
-            If T070PrtLblCnfMst_Insert_copy <= -100 Then
-                T070PrtLblCnfMst_Insert_copy = -100
+            If T070PrtLblCnfMst_Insert_copy <= DB_NG Then
+                T070PrtLblCnfMst_Insert_copy = DB_NG
                 Exit Function
             Else
-                If T070PrtLblCnfMst_Insert_copy >= 0 Then
-                    T070PrtLblCnfMst_Insert_copy = 0
+                If T070PrtLblCnfMst_Insert_copy >= DB_OK Then
+                    T070PrtLblCnfMst_Insert_copy = DB_OK
                     Exit Function
                 End If
             End If
-            T070PrtLblCnfMst_Insert_copy = -1
+            T070PrtLblCnfMst_Insert_copy = DB_ERROR
 
             Exit Function
         Catch ex As Exception
             ' As in Delete, an exception ends as -100 after the message is shown, so it cannot
             ' be told apart from a database error.
             MsgBox(ex.Message, , "例外発生5203")
-            T070PrtLblCnfMst_Insert_copy = -100
+            T070PrtLblCnfMst_Insert_copy = DB_NG
         Finally
         End Try
     End Function
@@ -287,7 +287,7 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
 
         Try
             '初期化
-            T070PrtLblCnfMst_Select_key_check = -1
+            T070PrtLblCnfMst_Select_key_check = DB_ERROR
             s_sql.Length = 0
 
             '---------------------------------------------------------------------------------------------------------------------
@@ -313,8 +313,8 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
             ' A result above zero is returned unchanged, so callers get a positive value when
             ' matching rows exist. Zero and -99 to -1 both fall through to -1, the same value
             ' set at the start. Results of -100 or below become -100.
-            If Return_value <= -100 Then
-                T070PrtLblCnfMst_Select_key_check = -100
+            If Return_value <= DB_NG Then
+                T070PrtLblCnfMst_Select_key_check = DB_NG
                 Exit Function
             Else
                 If Return_value > 0 Then
@@ -322,12 +322,12 @@ Public Class TBL_TELMEVEX_T070PrtLblCnfMst_Class
                     Exit Function
                 End If
             End If
-            T070PrtLblCnfMst_Select_key_check = -1
+            T070PrtLblCnfMst_Select_key_check = DB_ERROR
 
             Exit Function
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5205")
-            T070PrtLblCnfMst_Select_key_check = -100
+            T070PrtLblCnfMst_Select_key_check = DB_NG
         Finally
         End Try
 
@@ -412,7 +412,7 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
 
         Try
             '初期化
-            T070SepDefLdgShtMstBDw_Delete = -1
+            T070SepDefLdgShtMstBDw_Delete = DB_ERROR
             s_sql.Length = 0
 
             '---------------------------------------------------------------------------------------------------------------------
@@ -431,21 +431,21 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
             T070SepDefLdgShtMstBDw_Delete = ccDbtool.SqlExecuteNoQuery(s_sql.ToString)
             ' The mapping is the same as in the other table's Delete: -100 or below becomes
             ' -100, zero or above becomes 0, and -99 to -1 becomes -1.
-            If T070SepDefLdgShtMstBDw_Delete <= -100 Then
-                T070SepDefLdgShtMstBDw_Delete = -100
+            If T070SepDefLdgShtMstBDw_Delete <= DB_NG Then
+                T070SepDefLdgShtMstBDw_Delete = DB_NG
                 Exit Function
             Else
-                If T070SepDefLdgShtMstBDw_Delete >= 0 Then
-                    T070SepDefLdgShtMstBDw_Delete = 0
+                If T070SepDefLdgShtMstBDw_Delete >= DB_OK Then
+                    T070SepDefLdgShtMstBDw_Delete = DB_OK
                     Exit Function
                 End If
             End If
-            T070SepDefLdgShtMstBDw_Delete = -1
+            T070SepDefLdgShtMstBDw_Delete = DB_ERROR
 
             Exit Function
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5222")
-            T070SepDefLdgShtMstBDw_Delete = -100
+            T070SepDefLdgShtMstBDw_Delete = DB_NG
         Finally
         End Try
     End Function
@@ -463,7 +463,7 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
 
         Try
             '初期化
-            T070SepDefLdgShtMstBDw_Insert_copy = -1
+            T070SepDefLdgShtMstBDw_Insert_copy = DB_ERROR
             s_sql.Length = 0
 
             '---------------------------------------------------------------------------------------------------------------------
@@ -519,21 +519,21 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
             T070SepDefLdgShtMstBDw_Insert_copy = ccDbtool.SqlExecuteNoQuery(s_sql.ToString)
             ' The result maps the same way as in the other methods: -100 or below becomes
             ' -100, zero or above becomes 0, and -99 to -1 becomes -1.
-            If T070SepDefLdgShtMstBDw_Insert_copy <= -100 Then
-                T070SepDefLdgShtMstBDw_Insert_copy = -100
+            If T070SepDefLdgShtMstBDw_Insert_copy <= DB_NG Then
+                T070SepDefLdgShtMstBDw_Insert_copy = DB_NG
                 Exit Function
             Else
-                If T070SepDefLdgShtMstBDw_Insert_copy >= 0 Then
-                    T070SepDefLdgShtMstBDw_Insert_copy = 0
+                If T070SepDefLdgShtMstBDw_Insert_copy >= DB_OK Then
+                    T070SepDefLdgShtMstBDw_Insert_copy = DB_OK
                     Exit Function
                 End If
             End If
-            T070SepDefLdgShtMstBDw_Insert_copy = -1
+            T070SepDefLdgShtMstBDw_Insert_copy = DB_ERROR
 
             Exit Function
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5223")
-            T070SepDefLdgShtMstBDw_Insert_copy = -100
+            T070SepDefLdgShtMstBDw_Insert_copy = DB_NG
         Finally
         End Try
     End Function
@@ -571,7 +571,7 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
 
         Try
             '初期化
-            T070SepDefLdgShtMstBDw_Select_key_check = -1
+            T070SepDefLdgShtMstBDw_Select_key_check = DB_ERROR
             s_sql.Length = 0
 
             '---------------------------------------------------------------------------------------------------------------------
@@ -595,8 +595,8 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
             Return_value = ccDbtool.SqlSelect(s_sql.ToString, dt_P_T070SepDefLdgShtMstBDw)
             ' A positive result is returned as it is. Zero and -99 to -1 end as -1, and -100
             ' or below becomes -100.
-            If Return_value <= -100 Then
-                T070SepDefLdgShtMstBDw_Select_key_check = -100
+            If Return_value <= DB_NG Then
+                T070SepDefLdgShtMstBDw_Select_key_check = DB_NG
                 Exit Function
             Else
                 If Return_value > 0 Then
@@ -604,12 +604,12 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstBDw_Class
                     Exit Function
                 End If
             End If
-            T070SepDefLdgShtMstBDw_Select_key_check = -1
+            T070SepDefLdgShtMstBDw_Select_key_check = DB_ERROR
 
             Exit Function
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5225")
-            T070SepDefLdgShtMstBDw_Select_key_check = -100
+            T070SepDefLdgShtMstBDw_Select_key_check = DB_NG
         Finally
         End Try
 

@@ -56,7 +56,7 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
         Try
-            int_Result = -1
+            int_Result = DB_ERROR
             sql.Length = 0
             sql.Append("Delete ")
             sql.Append(" From")
@@ -69,16 +69,16 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
             int_Result = ccDbtool.SqlExecuteNoQuery(sql.ToString)
             ' A non-negative count is collapsed to 0, so callers cannot tell how many rows were
             ' removed.
-            If int_Result <= -100 Then  ''// エラーの場合
-                int_Result = -100
-            ElseIf int_Result >= 0 Then
-                int_Result = 0
+            If int_Result <= DB_NG Then  ''// エラーの場合
+                int_Result = DB_NG
+            ElseIf int_Result >= DB_OK Then
+                int_Result = DB_OK
             Else
-                int_Result = -1
+                int_Result = DB_ERROR
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "例外発生5242")
-            int_Result = -100
+            int_Result = DB_NG
         Finally
         End Try
         Return int_Result
@@ -91,7 +91,7 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
         Try
-            int_Result = -1
+            int_Result = DB_ERROR
             sql.Length = 0
             ' No column list is given, so the select list must keep the table's column order and
             ' count. A column added to the table must be added here in the same place.
@@ -119,16 +119,16 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
             ' Rows the new group and user already hold are not cleared by this method.
             sql.Append(" [T070SepDefLdgShtMstHer].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
             int_Result = ccDbtool.SqlExecuteNoQuery(sql.ToString)
-            If int_Result <= -100 Then  ''// エラーの場合
-                int_Result = -100
-            ElseIf int_Result >= 0 Then
-                int_Result = 0
+            If int_Result <= DB_NG Then  ''// エラーの場合
+                int_Result = DB_NG
+            ElseIf int_Result >= DB_OK Then
+                int_Result = DB_OK
             Else
-                int_Result = -1
+                int_Result = DB_ERROR
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "例外発生5243")
-            int_Result = -100
+            int_Result = DB_NG
         Finally
         End Try
         Return int_Result
@@ -150,7 +150,7 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
         Try
-            int_Result = -1
+            int_Result = DB_ERROR
             sql.Length = 0
             sql.Append("Select ")
             sql.Append(" [T070SepDefLdgShtMstHer].[com_member_id],")
@@ -165,17 +165,17 @@ Public Class TBL_TELMEVEX_T070SepDefLdgShtMstHer_Class
             sql.Append(" [T070SepDefLdgShtMstHer].[login_group_id] = " & SqlHelper.GetSqlCharForString(s_login_group_id) & " AND")
             sql.Append(" [T070SepDefLdgShtMstHer].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
             int_Result = ccDbtool.SqlSelect(sql.ToString, dt_P_T070SepDefLdgShtMstHer)
-            If int_Result <= -100 Then  ''// エラーの場合
-                int_Result = -100
+            If int_Result <= DB_NG Then  ''// エラーの場合
+                int_Result = DB_NG
             ElseIf int_Result > 0 Then
                 int_Result = int_Result
             Else
                 ' A result of 0, or any value from -1 to -99, all become -1.
-                int_Result = -1
+                int_Result = DB_ERROR
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "例外発生5245")
-            int_Result = -100
+            int_Result = DB_NG
         Finally
         End Try
         Return int_Result

@@ -56,7 +56,7 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
         Try
-            int_Result = -1
+            int_Result = DB_ERROR
             sql.Length = 0
             sql.Append("Delete ")
             sql.Append(" From")
@@ -69,16 +69,16 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
             int_Result = ccDbtool.SqlExecuteNoQuery(sql.ToString)
             ' A non-negative count is collapsed to 0, so callers cannot tell how many rows were
             ' removed.
-            If int_Result <= -100 Then  ''// エラーの場合
-                int_Result = -100
-            ElseIf int_Result >= 0 Then
-                int_Result = 0
+            If int_Result <= DB_NG Then  ''// エラーの場合
+                int_Result = DB_NG
+            ElseIf int_Result >= DB_OK Then
+                int_Result = DB_OK
             Else
-                int_Result = -1
+                int_Result = DB_ERROR
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "例外発生5242")
-            int_Result = -100
+            int_Result = DB_NG
         Finally
         End Try
         Return int_Result
@@ -91,7 +91,7 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
         Try
-            int_Result = -1
+            int_Result = DB_ERROR
             sql.Length = 0
             ' No column list is given, so the select list must keep the table's column order and
             ' count, with field1 to field18 after the four key columns. A column added to the
@@ -129,16 +129,16 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
             ' Rows the new group and user already hold are not cleared by this method.
             sql.Append(" [T070SysControl].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
             int_Result = ccDbtool.SqlExecuteNoQuery(sql.ToString)
-            If int_Result <= -100 Then  ''// エラーの場合
-                int_Result = -100
-            ElseIf int_Result >= 0 Then
-                int_Result = 0
+            If int_Result <= DB_NG Then  ''// エラーの場合
+                int_Result = DB_NG
+            ElseIf int_Result >= DB_OK Then
+                int_Result = DB_OK
             Else
-                int_Result = -1
+                int_Result = DB_ERROR
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "例外発生5243")
-            int_Result = -100
+            int_Result = DB_NG
         Finally
         End Try
         Return int_Result
@@ -160,7 +160,7 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
         Dim int_Result As Integer = 0
         Dim sql As New System.Text.StringBuilder
         Try
-            int_Result = -1
+            int_Result = DB_ERROR
             sql.Length = 0
             sql.Append("Select ")
             sql.Append(" [T070SysControl].[com_member_id],")
@@ -175,17 +175,17 @@ Public Class TBL_TELMEVEX_T070SysControl_Class
             sql.Append(" [T070SysControl].[login_group_id] = " & SqlHelper.GetSqlCharForString(s_login_group_id) & " AND")
             sql.Append(" [T070SysControl].[login_user_id] = " & SqlHelper.GetSqlCharForString(s_login_user_id))
             int_Result = ccDbtool.SqlSelect(sql.ToString, dt_P_T070SysControl)
-            If int_Result <= -100 Then  ''// エラーの場合
-                int_Result = -100
+            If int_Result <= DB_NG Then  ''// エラーの場合
+                int_Result = DB_NG
             ElseIf int_Result > 0 Then
                 int_Result = int_Result
             Else
                 ' A result of 0, or any value from -1 to -99, all become -1.
-                int_Result = -1
+                int_Result = DB_ERROR
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "例外発生5245")
-            int_Result = -100
+            int_Result = DB_NG
         Finally
         End Try
         Return int_Result

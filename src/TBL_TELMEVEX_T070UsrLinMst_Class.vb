@@ -211,7 +211,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         Dim sb_sql As New StringBuilder
 
         Try
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
 
             '*******************************
             'sql文の生成
@@ -236,19 +236,19 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
             ' Any non-negative result of SqlExecuteNoQuery is reported as 0, -100 or below as
             ' -100, and -1 to -99 as -1, so the return value carries no row count. Insert, Update
             ' and the copy map results the same way.
-            If i_db_ret <= -100 Then
-                i_db_ret = -100
+            If i_db_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
-            ElseIf 0 <= i_db_ret Then
-                i_db_ret = 0
+            ElseIf DB_OK <= i_db_ret Then
+                i_db_ret = DB_OK
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5263")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
         End Try
@@ -273,7 +273,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         Dim sb_sql As New StringBuilder
 
         Try
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
 
             '*****************************************************
             'sql文の生成
@@ -386,19 +386,19 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
             ' and nothing is inserted.
             i_db_ret = ccDbtool.SqlExecuteNoQuery(sb_sql.ToString)
 
-            If i_db_ret <= -100 Then
-                i_db_ret = -100
+            If i_db_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
-            ElseIf 0 <= i_db_ret Then
-                i_db_ret = 0
+            ElseIf DB_OK <= i_db_ret Then
+                i_db_ret = DB_OK
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5264")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 
@@ -422,7 +422,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         Try
             ' Cut_Type_Conv must run before the SQL is built. It rewrites s_toroku_ymd and
             ' s_koshin_ymd as parsed dates and fills i_shiharai_kigen, which the statement reads.
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
             '*******************************
             '日時・数値の型変換
             '*******************************
@@ -581,19 +581,19 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
 
             i_db_ret = ccDbtool.SqlExecuteNoQuery(sb_sql.ToString)
 
-            If i_db_ret <= -100 Then
-                i_db_ret = -100
+            If i_db_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
-            ElseIf 0 <= i_db_ret Then
-                i_db_ret = 0
+            ElseIf DB_OK <= i_db_ret Then
+                i_db_ret = DB_OK
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5265")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 
@@ -617,7 +617,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         Try
             ' Cut_Type_Conv must run first for the same reason as in T070UsrLinMst_Insert: the Set
             ' list reads the reformatted dates and i_shiharai_kigen.
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
             '*******************************
             '日時・数値の型変換
             '*******************************
@@ -708,19 +708,19 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
 
             i_db_ret = ccDbtool.SqlExecuteNoQuery(sb_sql.ToString)
 
-            If i_db_ret <= -100 Then
-                i_db_ret = -100
+            If i_db_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
-            ElseIf 0 <= i_db_ret Then
-                i_db_ret = 0
+            ElseIf DB_OK <= i_db_ret Then
+                i_db_ret = DB_OK
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5266")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 
@@ -790,7 +790,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         i_ret = 0
 
         Try
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
             '*****************************************************
             'sql文の生成
             '*****************************************************
@@ -823,8 +823,8 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
             ' A select with rows returns the row count; zero rows, or any result from -1 to -99,
             ' becomes -1. Column types are captured only when rows came back, so s_Col_type keeps
             ' the previous select's types otherwise.
-            If i_ret <= -100 Then
-                i_db_ret = -100
+            If i_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
             ElseIf 0 < i_ret Then
                 '取得データカラムタイプ情報取得
@@ -832,12 +832,12 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
                 i_db_ret = i_ret
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5268")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 
@@ -862,7 +862,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         i_ret = 0
 
         Try
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
             '*****************************************************
             'sql文の生成
             '*****************************************************
@@ -969,8 +969,8 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
 
             i_ret = ccDbtool.SqlSelect(sb_sql.ToString, dt_P_T070UsrLinMst)
 
-            If i_ret <= -100 Then
-                i_db_ret = -100
+            If i_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
             ElseIf 0 < i_ret Then
                 '取得データカラムタイプ情報取得
@@ -978,12 +978,12 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
                 i_db_ret = i_ret
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5269")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 
@@ -1008,7 +1008,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         i_ret = 0
 
         Try
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
             '*****************************************************
             'sql文の生成
             '*****************************************************
@@ -1113,8 +1113,8 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
 
             i_ret = ccDbtool.SqlSelect(sb_sql.ToString, dt_P_T070UsrLinMst)
 
-            If i_ret <= -100 Then
-                i_db_ret = -100
+            If i_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
             ElseIf 0 < i_ret Then
                 '取得データカラムタイプ情報取得
@@ -1122,12 +1122,12 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
                 i_db_ret = i_ret
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5270")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 
@@ -1152,7 +1152,7 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
         i_ret = 0
 
         Try
-            i_db_ret = -1
+            i_db_ret = DB_ERROR
             '*****************************************************
             'sql文の生成
             '*****************************************************
@@ -1256,8 +1256,8 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
 
             i_ret = ccDbtool.SqlSelect(sb_sql.ToString, dt_P_T070UsrLinMst)
 
-            If i_ret <= -100 Then
-                i_db_ret = -100
+            If i_ret <= DB_NG Then
+                i_db_ret = DB_NG
                 Exit Try
             ElseIf 0 < i_ret Then
                 '取得データカラムタイプ情報取得
@@ -1265,12 +1265,12 @@ Public Class TBL_TELMEVEX_T070UsrLinMst_Class
                 i_db_ret = i_ret
                 Exit Try
             Else
-                i_db_ret = -1
+                i_db_ret = DB_ERROR
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生5271")
-            i_db_ret = -100
+            i_db_ret = DB_NG
         Finally
             ' 終了処理
 

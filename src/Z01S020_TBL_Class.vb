@@ -119,7 +119,7 @@ Public Class TBL_TELMEVEX_T070MemberDic_Class
             '-------------------------------------------------------------------
             '　戻り値初期化（0:無し 1:有り -1:エラー）
             '-------------------------------------------------------------------
-            i_Ret = -1
+            i_Ret = DB_ERROR
 
             Dim dtNow As Date = Date.Now
 
@@ -178,8 +178,8 @@ Public Class TBL_TELMEVEX_T070MemberDic_Class
 
             ' Any result of -100 or lower from the select is passed back as exactly -100, so
             ' callers can tell a database failure apart from an empty result.
-            If i_Getcnt <= -100 Then
-                i_Ret = -100
+            If i_Getcnt <= DB_NG Then
+                i_Ret = DB_NG
                 GoTo Proc_End
             End If
 
@@ -200,13 +200,13 @@ Public Class TBL_TELMEVEX_T070MemberDic_Class
             Else
                 ' An empty result also returns -1, the same value as an exception, so callers
                 ' cannot use -1 alone to tell "no rows" from an error.
-                i_Ret = -1
+                i_Ret = DB_ERROR
             End If
 
 Proc_End:
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5083")
-            i_Ret = -1
+            i_Ret = DB_ERROR
         Finally
 
         End Try
@@ -453,7 +453,7 @@ Public Class TBL_TELMEVEX_T070MemberLinDic_Class
             '-------------------------------------------------------------------
             '　戻り値初期化（0:正常 -1:エラー）
             '-------------------------------------------------------------------
-            i_Ret = -1
+            i_Ret = DB_ERROR
 
             '-------------------------------------------------------------------
             '　SQL文の作成
@@ -474,17 +474,17 @@ Public Class TBL_TELMEVEX_T070MemberLinDic_Class
             '-------------------------------------------------------------------
             i_Ret = ccDbtool.SqlExecuteNoQuery(st_SQL.ToString())
 
-            If i_Ret <= -100 Then
-                i_Ret = -100
+            If i_Ret <= DB_NG Then
+                i_Ret = DB_NG
                 GoTo Proc_End
             End If
 
             ' Any non-negative count, including zero deleted rows, is reported as 0; -100 or lower
             ' stays -100 and other negatives become -1.
-            If (i_Ret >= 0) Then
-                i_Ret = 0
+            If (i_Ret >= DB_OK) Then
+                i_Ret = DB_OK
             Else
-                i_Ret = -1
+                i_Ret = DB_ERROR
             End If
 
 Proc_End:
@@ -492,7 +492,7 @@ Proc_End:
             MsgBox(ex.Message, , "例外発生5102")
             ' An exception returns -100 here, whereas the select methods of the other class return
             ' -1 on an exception.
-            i_Ret = -100
+            i_Ret = DB_NG
         Finally
 
         End Try
@@ -524,7 +524,7 @@ Proc_End:
             '-------------------------------------------------------------------
             '　戻り値初期化（0:正常 -1:エラー）
             '-------------------------------------------------------------------
-            i_Ret = -1
+            i_Ret = DB_ERROR
 
             Dim dtNow As Date = Date.Now
 
@@ -573,22 +573,22 @@ Proc_End:
             '-------------------------------------------------------------------
             i_Ret = ccDbtool.SqlExecuteNoQuery(st_SQL.ToString())
 
-            If i_Ret <= -100 Then
-                i_Ret = -100
+            If i_Ret <= DB_NG Then
+                i_Ret = DB_NG
                 GoTo Proc_End
             End If
 
             ' Returns 0 even when no source row matched and nothing was inserted.
-            If (i_Ret >= 0) Then
-                i_Ret = 0
+            If (i_Ret >= DB_OK) Then
+                i_Ret = DB_OK
             Else
-                i_Ret = -1
+                i_Ret = DB_ERROR
             End If
 
 Proc_End:
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5103")
-            i_Ret = -100
+            i_Ret = DB_NG
         Finally
 
         End Try
@@ -641,7 +641,7 @@ Proc_End:
             '-------------------------------------------------------------------
             '　戻り値初期化（0:無し 1:有り -1:エラー）
             '-------------------------------------------------------------------
-            i_Ret = -1
+            i_Ret = DB_ERROR
 
 
             Dim dtNow As Date = Date.Now
@@ -673,8 +673,8 @@ Proc_End:
             '-------------------------------------------------------------------
             i_Getcnt = ccDbtool.SqlSelect(st_SQL.ToString(), dt_P_T070MemberLinDic)
 
-            If i_Getcnt <= -100 Then
-                i_Ret = -100
+            If i_Getcnt <= DB_NG Then
+                i_Ret = DB_NG
                 GoTo Proc_End
             End If
 
@@ -687,13 +687,13 @@ Proc_End:
                 i_Ret = i_Getcnt
 
             Else
-                i_Ret = -1
+                i_Ret = DB_ERROR
             End If
 
 Proc_End:
         Catch ex As Exception
             MsgBox(ex.Message, , "例外発生5105")
-            i_Ret = -100
+            i_Ret = DB_NG
 
         Finally
 
