@@ -96,7 +96,6 @@ Public Class TBL_EB_mbNiokuri_Class
         ' Nothing is released here and the DB tool is not closed. The result is 0 in every case.
         Try
 
-
         Catch exp As Exception
 
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生1101")

@@ -86,7 +86,6 @@ Public Class TBL_EB_mbOtodoke_Class
         ' Nothing is released here, and the result is 0 in every case.
         Try
 
-
         Catch exp As Exception
 
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生1121")

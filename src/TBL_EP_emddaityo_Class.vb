@@ -60,7 +60,6 @@ Public Class TBL_EP_emddaityo_Class
 
         Try
 
-
         Catch exp As Exception
 
             MsgBox(exp.Message, MsgBoxStyle.OkOnly, "例外発生2001")

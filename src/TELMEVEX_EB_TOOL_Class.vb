@@ -114,7 +114,6 @@ Public Class TELMEVEX_EB_TOOL_Class
         Dim cTELMEVEX_T070AtcMst As TBL_TELMEVEX_T070AtcMst_Class = Nothing
 
 
-
         cDBTOOL_moto = Nothing
         cDBTOOL_saki = Nothing
 
@@ -865,7 +864,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             For i_wk = 0 To as_out.Length - 1
                 as_out(i_wk) = s_cut_str(i_wk)
 
-                i_lng(i_wk) = cEB_mbNiokuri.ccDbtool.SUB_Unicode_lenght(as_out(i_wk).Trim)
+                i_lng(i_wk) = cEB_mbNiokuri.ccDbtool.SUB_Unicode_length(as_out(i_wk).Trim)
             Next i_wk
 
             ' When both parts fit within 25, the department goes on line one and the name on line
@@ -908,9 +907,9 @@ Public Class TELMEVEX_EB_TOOL_Class
                         + cEB_mbNiokuri.s_clntgou_num.Trim _
                         + cEB_mbNiokuri.s_clnttatenm_knj.Trim _
                         + cEB_mbNiokuri.s_clntheya_no.Trim
-            i_lng1 = cEB_mbNiokuri.ccDbtool.SUB_Unicode_lenght(s_wk)
+            i_lng1 = cEB_mbNiokuri.ccDbtool.SUB_Unicode_length(s_wk)
             If i_lng1 <= 20 Then
-                i_lng2 = cEB_mbNiokuri.ccDbtool.SUB_Unicode_lenght(s_wk1)
+                i_lng2 = cEB_mbNiokuri.ccDbtool.SUB_Unicode_length(s_wk1)
             End If
             ' Short addresses keep prefecture and city together on the first line. The 20 limit
             ' includes the full-width space between them. The rest of the address is split over
@@ -919,8 +918,8 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' i_lng1 is over 20, i_lng2 stays at the 0 set above and AndAlso does not read it.
             If i_lng1 <= 20 AndAlso i_lng2 <= 40 Then
                 ReDim s_cut_str(1)
-                ' The piece count passed here must match the slots in s_cut_str. ReDim s_cut_str(1) gives
-                ' 2 slots for a count of 2, and ReDim s_cut_str(2) gives 3 slots for a count of 3.
+                ' The piece count passed here must match the slots in s_cut_str. ReDim s_cut_str(1)
+                ' gives 2 slots for a count of 2, and ReDim s_cut_str(2) gives 3 slots for a count of 3.
                 ' Change the ReDim and the count together.
                 cEB_mbNiokuri.ccDbtool.SUB_Unicode_mult_substring(s_wk1, s_cut_str, 2, 12, 25)
                 cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_wk
@@ -1052,7 +1051,7 @@ Public Class TELMEVEX_EB_TOOL_Class
             For i_wk = 0 To as_out.Length - 1
                 as_out(i_wk) = s_cut_str(i_wk)
 
-                i_lng(i_wk) = cEB_mbOtodoke.ccDbtool.SUB_Unicode_lenght(as_out(i_wk).Trim)
+                i_lng(i_wk) = cEB_mbOtodoke.ccDbtool.SUB_Unicode_length(as_out(i_wk).Trim)
             Next i_wk
 
             ' Same two-line rule as for senders: department on line one and name on line two if
@@ -1092,9 +1091,9 @@ Public Class TELMEVEX_EB_TOOL_Class
                         + cEB_mbOtodoke.s_shipgou_num.Trim _
                         + cEB_mbOtodoke.s_shiptatenm_knj.Trim _
                         + cEB_mbOtodoke.s_shipheya_no.Trim
-            i_lng1 = cEB_mbOtodoke.ccDbtool.SUB_Unicode_lenght(s_wk)
+            i_lng1 = cEB_mbOtodoke.ccDbtool.SUB_Unicode_length(s_wk)
             If i_lng1 <= 20 Then
-                i_lng2 = cEB_mbOtodoke.ccDbtool.SUB_Unicode_lenght(s_wk1)
+                i_lng2 = cEB_mbOtodoke.ccDbtool.SUB_Unicode_length(s_wk1)
             End If
             ' Same layout rule as for senders: prefecture and city with the space on line one if
             ' they are no longer than 20, and the remainder no longer than 40 goes to lines two
@@ -1102,8 +1101,8 @@ Public Class TELMEVEX_EB_TOOL_Class
             ' pieces.
             If i_lng1 <= 20 AndAlso i_lng2 <= 40 Then
                 ReDim s_cut_str(1)
-                ' The piece count must match the slots in s_cut_str: 2 here after ReDim s_cut_str(1), and
-                ' 3 in the other branch after ReDim s_cut_str(2).
+                ' The piece count must match the slots in s_cut_str: 2 here after ReDim s_cut_str(1),
+                ' and 3 in the other branch after ReDim s_cut_str(2).
                 cEB_mbOtodoke.ccDbtool.SUB_Unicode_mult_substring(s_wk1, s_cut_str, 2, 12, 25)
                 cTELMEVEX_T070CliMst.s_kokyaku_adr1 = s_wk
                 cTELMEVEX_T070CliMst.s_kokyaku_adr2 = s_cut_str(0)

@@ -76,14 +76,11 @@ Public Class TELMEVEX_EP_TOOL_Class
     ''' <remarks></remarks>
     Public Function close() As Integer
 
-
         Try
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "例外発生701")
         Finally
-            ' Finally runs after the Catch as well, so this function always returns 0, even
-            ' when an exception was shown.
         End Try
 
         Return 0
@@ -618,7 +615,6 @@ Exit_Try:
                                             , ByRef cTELMEVEX_USER As TBL_TELMEVEX_USER_Class _
                                             )
 
-
         ' An exception here is shown but not passed on. The caller then still calls Cat_Csv
         ' and writes a line from whatever fields were set before the failure. The same holds
         ' for every other setter in this class.
@@ -1019,8 +1015,6 @@ Exit_Try:
                                             , ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class _
                                             )
 
-
-
         Try
 
             ' Cleared first because the same instance serves every sender and recipient row.
@@ -1120,8 +1114,6 @@ Exit_Try:
                                               ByRef cEP_emktodsaki As TBL_EP_emktodsaki_Class _
                                             , ByRef cTELMEVEX_T070CliMst As TBL_TELMEVEX_T070CliMst_Class _
                                             )
-
-
 
         Try
 

@@ -809,7 +809,7 @@ Public Class TELMEVEX_YP_TOOL_Class
                 If i < s_str_dt.Length Then
                     s_sp_str(i) = s_str_dt(i)
                 End If
-                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
+                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_length(s_sp_str(i).Trim)
             Next i
 
             ' When both lines are within 25, the source line breaks are kept as they are.
@@ -834,7 +834,7 @@ Public Class TELMEVEX_YP_TOOL_Class
                 If i < s_str_dt.Length Then
                     s_sp_str(i) = s_str_dt(i)
                 End If
-                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
+                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_length(s_sp_str(i).Trim)
             Next i
             ' Kana names follow the same rule as names, but with a limit of 30. The 30 passed to
             ' the re-split must match this test.
@@ -875,7 +875,7 @@ Public Class TELMEVEX_YP_TOOL_Class
                 If i < s_str_dt.Length Then
                     s_sp_str(i) = s_str_dt(i)
                 End If
-                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_lenght(s_sp_str(i).Trim)
+                i_lng(i) = cYP_MST_CUST.ccDbtool.SUB_Unicode_length(s_sp_str(i).Trim)
             Next i
             ' The address uses up to three lines of 25. A single overlong line of 26 to 50 is
             ' split in two only when one of the other lines is empty, so the existing short line

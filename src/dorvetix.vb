@@ -216,7 +216,6 @@ Module DORVETIX_Module
     ''' <remarks></remarks>
     Public Sub Sub_Run_Init_com_member_nm(ByRef s_P_com_member_id As String, ByRef s_P_com_member_nm As String)
 
-
         Dim mThread_member_nm_mutex As New System.Threading.Mutex
         '再生中ですか,
 

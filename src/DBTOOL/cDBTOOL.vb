@@ -229,7 +229,6 @@ Namespace DBTOOL
             ' field stay Nothing. This array replaces the caller's array.
             Dim s_cut_item(i_P_max) As String ' 内部配列項目数
 
-
             Try
                 Ret = 0
 
@@ -243,10 +242,10 @@ Namespace DBTOOL
                 iwid = 0
                 i_close_cnt = 0
 
-                ' i_field_start is the start and iwid the length of the current field; i_close_cnt is how many
-                ' fields the current char closes. Each field is cut with one Substring, so the
-                ' quotes around a quoted field are left out, and a doubled quote inside it becomes
-                ' one.
+                ' i_field_start is the start and iwid the length of the current field; i_close_cnt
+                ' is how many fields the current char closes. Each field is cut with one Substring,
+                ' so the quotes around a quoted field are left out, and a doubled quote inside it
+                ' becomes one.
                 For ss = 0 To i_len - 1    ' 最初を探す
                     If i_in_quote = 0 Then
                         If s_InRec.Substring(ss, 1) = "," Then
@@ -428,7 +427,7 @@ Namespace DBTOOL
                 s_P_item = ""
             Else
                 s_P_item = s_P_item.Replace(vbCr, "").Replace(vbLf, "")
-                i = SUB_Unicode_lenght(s_P_item.Trim)
+                i = SUB_Unicode_length(s_P_item.Trim)
                 ' The width check uses the trimmed text, but text within the size keeps its
                 ' spaces. Text over the size becomes the first i_P_item_size full-width units of
                 ' the trimmed text.
@@ -450,7 +449,7 @@ Namespace DBTOOL
             Else
                 'cr_lf対策
                 s_P_item = s_P_item.Replace(vbCrLf, vbTab).Replace(vbCr, vbTab).Replace(vbLf, vbTab)
-                i = SUB_Unicode_lenght(s_P_item.Trim)
+                i = SUB_Unicode_length(s_P_item.Trim)
                 If i > i_P_item_size Then
                     SUB_Unicode_mult_substring(s_P_item.Trim, out, 1, i_P_item_size, i_P_item_size)
                     s_P_item = out(0)
@@ -476,7 +475,7 @@ Namespace DBTOOL
             Dim n As Integer = 0
             Try
                 Ret = 0
-                i_string_len = SUB_Unicode_lenght(s_P_string)
+                i_string_len = SUB_Unicode_length(s_P_string)
                 ' Piece length is the total width divided by the piece count, rounded up, then
                 ' clamped to min and max. Example: width 120 over 3 pieces gives 40, raised to a
                 ' min of 50.
@@ -506,9 +505,8 @@ Namespace DBTOOL
             Return Ret
         End Function
         '-----------------------------
-        Public Function SUB_Unicode_lenght(ByVal s_P_item As String) As Integer
+        Public Function SUB_Unicode_length(ByVal s_P_item As String) As Integer
             Dim ss As Integer = 0
-
 
             Dim iwid = 0
             Dim s_string As String = ""
